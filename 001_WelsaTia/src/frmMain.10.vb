@@ -1,0 +1,533 @@
+Imports System.IO
+Imports System.Drawing
+Partial Public Class frmMain 'Re-open original class with just the methods added from this file.
+    Inherits System.Windows.Forms.Form
+
+    Private Sub txtSMTP_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        bIsChanged = True
+        ToggleSaveStatus(bIsChanged)
+        ' Clearing the server also unticks chkPW. Test is on only when both address and server are
+        ' non-empty.
+        If Len(txtSMTP.Text) = 0 Then
+            chkPW.Checked = False
+        End If
+        If Len(txtEmail.Text) > 0 And Len(txtSMTP.Text) > 0 Then
+            bEmailResults = True
+        Else
+            bEmailResults = False
+        End If
+        btnTest.Enabled = bEmailResults
+    End Sub 'If they change the email settings
+
+    Private Sub txtEmail_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        bIsChanged = True
+        ToggleSaveStatus(bIsChanged)
+        ' Clearing the address also unticks chkPW, the same as clearing the server.
+        If Len(txtEmail.Text) = 0 Then
+            chkPW.Checked = False
+        End If
+        If Len(txtEmail.Text) > 0 And Len(txtSMTP.Text) > 0 Then
+            bEmailResults = True
+        Else
+            bEmailResults = False
+        End If
+        btnTest.Enabled = bEmailResults
+    End Sub 'If they change the email settings
+
+    Private Sub txtPass_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        bIsChanged = True
+        ToggleSaveStatus(bIsChanged)
+        If Len(txtEmail.Text) > 0 And Len(txtSMTP.Text) > 0 Then
+            bEmailResults = True
+        Else
+            bEmailResults = False
+        End If
+        btnTest.Enabled = bEmailResults
+    End Sub 'If they change the email settings
+
+    Private Sub cbEmail_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+
+        If cbEmail.Checked Then
+            If Len(txtEmail.Text) > 0 And Len(txtSMTP.Text) > 0 Then
+                bEmailResults = True
+            Else
+                bEmailResults = False
+            End If
+            btnTest.Enabled = bEmailResults
+            txtEmail.Enabled = True
+            txtSMTP.Enabled = True
+            txtUser.Enabled = True
+            txtPass.Enabled = True
+            Label17.Enabled = True
+            Label18.Enabled = True
+            Label19.Enabled = True
+            Label20.Enabled = True
+            Label21.Enabled = True
+            ' Both heights change by the same 130 pixels (324 vs 194, 832 vs 702), so GroupBox3
+            ' stays 6 pixels below GroupBox1 and the form grows or shrinks by exactly the group's
+            ' change.
+            GroupBox1.Height = 324
+            GroupBox3.Top = GroupBox1.Top + GroupBox1.Height + 6
+            Me.Height = 832
+            cbEmail.Text = "Email Results:"
+            ' The register prompt is skipped while bLoadingQuestions is set, so loading a package
+            ' that has e-mail turned on does not raise it.
+            If bRegistered = False And bLoadingQuestions = False Then
+                PleaseRegister(vbTab + "- Sending results via e-mail", True, "cbEmail")
+            End If
+            ' The link is kept 2 pixels right of the checkbox, since the checkbox text and width
+            ' change with its state.
+            lnkToggleEmail.Left = cbEmail.Left + cbEmail.Width + 2
+            lnkToggleEmail.Visible = True
+            lnkToggleEmail.Text = "(Hide)"
+            txtEmail.Select()
+        Else
+            GroupBox1.Height = 194
+            GroupBox3.Top = GroupBox1.Top + GroupBox1.Height + 6
+            Me.Height = 702
+            cbEmail.Text = "Email Results..."
+            bEmailResults = False
+            btnTest.Enabled = bEmailResults
+            txtEmail.Enabled = False
+            txtSMTP.Enabled = False
+            txtUser.Enabled = False
+            txtPass.Enabled = False
+            lnkToggleEmail.Visible = False
+            lnkToggleEmail.Text = "(Show...)"
+            Label17.Enabled = False
+            Label18.Enabled = False
+            Label19.Enabled = False
+            Label20.Enabled = False
+            Label21.Enabled = False
+        End If
+    End Sub 'If they select the email results option
+
+    Private Sub btnTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        btnTest.Enabled = False 'Just to let them know it was pressed.
+        ' Every stored setting and bEmailResults is cleared first, so any failed check leaves
+        ' nothing from an earlier test.
+        sEmailResultsTo = ""
+        sEmailResultsFrom = ""
+        sSMTPServer = ""
+        sSMTPUser = ""
+        sSMTPPass = ""
+        bEmailResults = False
+        Try
+            If cbEmail.Checked Then
+                sEmailResultsTo = Trim(txtEmail.Text)
+                sEmailResultsFrom = Trim(txtEmail.Text)
+                ' The address must be non-empty and contain both "@" and ".". Otherwise the server
+                ' is never read and bEmailResults stays False.
+                If Len(sEmailResultsTo) > 0 And InStr(sEmailResultsTo, "@") > 0 And InStr(sEmailResultsTo, ".") > 0 Then
+                    sSMTPServer = Trim(txtSMTP.Text)
+                    If Len(sSMTPServer) > 0 Then
+                        If Len(sEmailResultsFrom) < 1 Or (InStr(sEmailResultsFrom, "@") <= 0 And InStr(sEmailResultsFrom, ".") <= 0) Then
+                            sEmailResultsFrom = sEmailResultsTo
+                        End If
+                        sSMTPUser = Trim(txtUser.Text)
+                        sSMTPPass = Trim(txtPass.Text)
+                        bEmailResults = True
+                    End If
+                End If
+            End If
+        Catch ex As Exception
+        End Try
+        ' EmailResults is called even when the checks failed. The invalid-address message shows
+        ' only when the checks failed, so a send failure after valid input shows nothing here.
+        If EmailResults("This is a test e-mail sent from FenreRel Builder.") = True Then
+            MsgBox("Test Sent! Please check your email to confirm.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Test Sent!")
+        Else
+            If bEmailResults = False Then
+                MsgBox("Invalid e-mail address specified! The test was not sent.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "Test Not Sent!")
+            End If
+        End If
+        ' The button comes back on only when the checks passed.
+        btnTest.Enabled = bEmailResults
+    End Sub 'Test the results e-mail feature
+
+    Private Sub btnFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFirst.Click
+        Try
+            ' Positions are 0-based, so below 1 means this is already the first question.
+            If iCurrentQuestion < 1 Then
+                Exit Sub
+            End If
+            ' The flag is set before the back handler is reused, so btnBack_Click runs with it
+            ' raised.
+            bQuestionJumpButton = True
+            btnBack_Click(sender, e)
+        Catch ex As Exception
+        End Try
+    End Sub 'Go To First Question in Quiz
+
+    Private Sub btnLast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLast.Click
+        Try
+            If iCurrentQuestion <= iTotalQuestions Then
+                If Trim(txtQuestion.Text) = "" Then
+                    ' While bIsSaving is set the messages are hidden, but the sub still exits
+                    ' without moving.
+                    If bIsSaving = False Then
+                        MsgBox("You must enter a question first!", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "Required field missing")
+                    End If
+                    Exit Sub
+                End If
+                If Trim(answer1.Text) = "" Or Trim(answer2.Text) = "" Then
+                    If bIsSaving = False Then
+                        MsgBox("You must enter at least 2 answers first!", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "Required field missing")
+                    End If
+                    Exit Sub
+                End If
+                ' Each later box overwrites the earlier one, so if several are ticked the
+                ' highest-numbered one is kept. 0 means none is ticked.
+                Dim iTmpAnswer As Integer = 0
+                If correct1.Checked = True Then
+                    iTmpAnswer = 1
+                End If
+                If correct2.Checked = True Then
+                    iTmpAnswer = 2
+                End If
+                If correct3.Checked = True Then
+                    iTmpAnswer = 3
+                End If
+                If correct4.Checked = True Then
+                    iTmpAnswer = 4
+                End If
+                If correct5.Checked = True Then
+                    iTmpAnswer = 5
+                End If
+                If correct6.Checked = True Then
+                    iTmpAnswer = 6
+                End If
+                If iTmpAnswer = 0 Then
+                    If bIsSaving = False Then
+                        MsgBox("You must select the correct answer first!", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "Required option missing")
+                    End If
+                    Exit Sub
+                End If
+                ' Images must be filled in order: image 2 needs image 1, and image 3 needs images
+                ' 1 and 2.
+                If (txtImage2.Text <> "" And txtImage.Text = "") Or (txtImage3.Text <> "" And (txtImage.Text = "" Or txtImage2.Text = "")) Then
+                    If bIsSaving = False Then
+                        MsgBox("Images must be in sequential order! i.e. If you select image 2 you must also select image 1, and if you select 3 you must also select 1 and 2!", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "Invalid option")
+                    End If
+                    Exit Sub
+                End If
+                ' The flag is set before the next handler is reused for the jump. Last is turned
+                ' off afterwards.
+                bQuestionJumpButton = True
+                btnNext_Click(sender, e)
+                btnLast.Enabled = False
+            End If
+        Catch ex As Exception
+        End Try
+        ' This runs outside the Try, so the menus are synced even after a failed check or an
+        ' exception.
+        Dim bResult As Boolean = UpdateMenus()
+    End Sub 'Save current question and Go To Last Question in Quiz
+
+    Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.Click
+        ' The position equal to iTotalQuestions cannot be removed. RemoveQuestion is given the
+        ' 1-based number of the current 0-based position.
+        If iCurrentQuestion = iTotalQuestions Then
+            Exit Sub
+        End If
+        If MsgBox("Are you sure you want to completely remove/delete " & GroupBox3.Text & " from this quiz?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2, "Are you sure?") = MsgBoxResult.Yes Then
+            RemoveQuestion(iCurrentQuestion + 1)
+        End If
+    End Sub 'Remove Current Question from Quiz
+
+    Private Sub btnClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClear.Click
+        If MsgBox("Are you sure you want to clear all data (question, answers, images, reason) for " & GroupBox3.Text & " ?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2, "Are you sure?") <> MsgBoxResult.Yes Then
+            Exit Sub
+        End If
+        answer1.Text = ""
+        answer2.Text = ""
+        answer3.Text = ""
+        answer4.Text = ""
+        answer5.Text = ""
+        answer6.Text = ""
+        correct1.Checked = False
+        correct2.Checked = False
+        correct3.Checked = False
+        correct4.Checked = False
+        correct5.Checked = False
+        correct6.Checked = False
+        txtQuestion.Text = ""
+        txtImage.Text = ""
+        txtImage2.Text = ""
+        txtImage3.Text = ""
+        txtDescription.Text = ""
+        ' Each image reset has its own Try, so one failure does not stop the others.
+        Try
+            frmImage.picImage.Image = My.Resources.noimage
+        Catch ex As Exception
+        End Try
+        Try
+            frmImage2.picImage.Image = My.Resources.noimage
+        Catch ex As Exception
+        End Try
+        Try
+            frmImage3.picImage.Image = My.Resources.noimage
+        Catch ex As Exception
+        End Try
+        If Trim(txtImage.Text) <> "" Then
+            Try
+                File.Delete(txtImage.Text)
+            Catch ex As Exception
+            End Try
+        End If
+        If Trim(txtImage2.Text) <> "" Then
+            Try
+                File.Delete(txtImage2.Text)
+            Catch ex As Exception
+            End Try
+        End If
+        If Trim(txtImage3.Text) <> "" Then
+            Try
+                File.Delete(txtImage3.Text)
+            Catch ex As Exception
+            End Try
+        End If
+    End Sub 'Clear all data from Current Question
+
+    Public Function UpdateMenus() As Boolean
+        Try
+            ' Delete is off at the iTotalQuestions position and when the count is negative.
+            If iCurrentQuestion = iTotalQuestions Or iTotalQuestions < 0 Then
+                btnDelete.Enabled = False
+            Else
+                btnDelete.Enabled = True
+            End If
+            ' The menu items only copy the buttons' Enabled state, so call this after the buttons
+            ' change. It always returns True.
+            mnuClear.Enabled = btnClear.Enabled
+            mnuRemove.Enabled = btnDelete.Enabled
+            mnuRemove.Enabled = btnDelete.Enabled
+            mnuNext.Enabled = btnNext.Enabled
+            mnuPrevious.Enabled = btnBack.Enabled
+            mnuFirst.Enabled = btnFirst.Enabled
+            mnuLast.Enabled = btnLast.Enabled
+        Catch ex As Exception
+        End Try
+        Return True
+    End Function 'Sync menus with toolbar
+
+    Private Sub mnuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Me.Close()
+    End Sub 'Exit
+
+    Private Sub mnuNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Call btnNew_Click(sender, e)
+    End Sub 'New
+
+    Private Sub mnuOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Call btnOpen_Click(sender, e)
+    End Sub 'Open
+
+    Private Sub mnuSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ' bSaveNow is cleared so btnSave_Click sees it as False when run from the menu.
+        bSaveNow = False
+        Call btnSave_Click(sender, e)
+    End Sub 'Save
+
+    Private Sub mnuNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Call btnNext_Click(sender, e)
+    End Sub 'Next Question
+
+    Private Sub mnuPrevious_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Call btnBack_Click(sender, e)
+    End Sub 'Previous Question
+
+    Private Sub mnuFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Call btnFirst_Click(sender, e)
+    End Sub 'First Question
+
+    Private Sub mnuLast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Call btnLast_Click(sender, e)
+    End Sub 'Last Question
+
+    Private Sub mnuClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Call btnClear_Click(sender, e)
+    End Sub 'Clear Current Question
+
+    Private Sub mnuRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Call btnDelete_Click(sender, e)
+    End Sub 'Remove Current Question
+
+    Private Sub FileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim bResult As Boolean = UpdateMenus()
+    End Sub 'Update Menus
+
+    Private Sub ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim bResult As Boolean = UpdateMenus()
+    End Sub 'Update Menus
+
+    Private Sub ViewToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim bResult As Boolean = UpdateMenus()
+    End Sub 'Update Menus
+
+    Private Sub txtUser_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        bIsChanged = True
+        ToggleSaveStatus(bIsChanged)
+        If Len(txtEmail.Text) > 0 And Len(txtSMTP.Text) > 0 Then
+            bEmailResults = True
+        Else
+            bEmailResults = False
+        End If
+        btnTest.Enabled = bEmailResults
+    End Sub 'If they change the email settings
+
+    Private Sub mnuRegister_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        If bRegistered = True Then
+            ' The shown name is the menu text with the first "&Registered to " removed. The
+            ' default button is No.
+            If MsgBox("You are already registered as """ & Replace(mnuRegister.Text, "&Registered to ", "", 1, 1) & """." & vbCrLf & vbCrLf & "Do you want to change your registration information?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, "Change registration information?") = MsgBoxResult.Yes Then
+                frmRegister.Owner = Me
+                frmRegister.ShowDialog()
+            End If
+        Else
+            frmRegister.Owner = Me
+            frmRegister.ShowDialog()
+        End If
+    End Sub 'Register or Change Registration
+
+    Public Sub OpenMRUFile(ByVal sFileName As String)
+        ' Nothing is opened unless CheckICSharpCode(False) returns True.
+        If CheckICSharpCode(False) = False Then
+            Exit Sub
+        End If
+
+        Try
+            ' Both an empty path and a missing file lead to ManageMRU("", False) and stop.
+            If sFileName <> "" Then
+                If File.Exists(sFileName) = False Then
+                    MsgBox(Chr(34) & sFileName & Chr(34) & vbCrLf & vbCrLf & "The selected Quiz Package does not exist!", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "Quiz Package Not Found!")
+                    ManageMRU("", False)
+                    Exit Sub 'Do nothing
+                End If
+            Else
+                ManageMRU("", False)
+                Exit Sub
+            End If
+        Catch ex As Exception
+            ManageMRU("", False)
+            Exit Sub
+        End Try
+
+        ' Unregistered users are stopped once three packages have been opened in this session. The
+        ' check comes before the unsaved-changes prompt, so a blocked open never asks to save.
+        If bRegistered = False Then
+            If iRegOpenCount >= 3 Then
+                PleaseRegister(vbTab & "- Opening more than 3 quiz packages per session", True, "")
+                Exit Sub
+            End If
+        End If
+        If bIsChanged = True Then
+            Dim tmpResult As MsgBoxResult = MsgBoxResult.Cancel
+            Try
+                ' The remaining count already includes this open, e.g. with iRegOpenCount = 1 the
+                ' text shows 3 - (1 + 1) = 1 open left.
+                tmpResult = MsgBox(IIf(bRegistered, "", "Please Note:" & vbCrLf & "You are limited to opening 3 quiz packages per session." & vbCrLf & "You have " & (3 - (iRegOpenCount + 1)) & " open(s) remaining in this session." & vbCrLf & "Please register to remove this limitation." & vbCrLf & vbCrLf) & "The " & IIf(sLastOpenedFile = "", "Untitled", Chr(34) & Path.GetFileName(sLastOpenedFile) & Chr(34)) & " Quiz Package file has changed." & vbCrLf & vbCrLf & "Do you want to save the changes?", MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNoCancel Or MsgBoxStyle.DefaultButton3)
+            Catch ex As Exception
+                ' This version leaves out the file name and is only reached when building the
+                ' first message throws.
+                tmpResult = MsgBox(IIf(bRegistered, "", "Please Note:" & vbCrLf & "You are limited to opening 3 quiz packages per session." & vbCrLf & "You have " & (3 - (iRegOpenCount + 1)) & " open(s) remaining in this session." & vbCrLf & "Please register to remove this limitation." & vbCrLf & vbCrLf) & "The Quiz Package file has changed." & vbCrLf & vbCrLf & "Do you want to save the changes?", MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNoCancel Or MsgBoxStyle.DefaultButton3)
+            End Try
+            ' No goes on without saving, Cancel stops, and Yes stops only when SaveQuiz returns
+            ' False. SaveQuiz gets True only when a file was opened before.
+            If tmpResult = MsgBoxResult.Yes Then
+                If SaveQuiz(IIf(sLastOpenedFile <> "", True, False)) = False Then
+                    Exit Sub
+                End If
+            ElseIf tmpResult = MsgBoxResult.Cancel Then
+                Exit Sub
+            End If
+        Else
+            If bRegistered = False Then
+                MsgBox("Please Note:" & vbCrLf & "You are limited to opening 3 quiz packages per session." & vbCrLf & "You have " & (3 - (iRegOpenCount + 1)) & " open(s) remaining in this session." & vbCrLf & "Please register to remove this limitation.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information)
+            End If
+        End If
+        Try
+            ' Quote marks are removed from the path before loading.
+            sQuestionFileName = Replace(sFileName, Chr(34), "")
+            LoadQuestions(sQuestionFileName, False)
+            ShowStatus("", False, True, True)
+            Try
+                ' Paths containing ".tmp" in any case do not change the dialog folders or the
+                ' saved last path.
+                If InStr(LCase(sFileName), ".tmp") = 0 Then
+                    save1.InitialDirectory = Path.GetDirectoryName(sFileName)
+                    open2.InitialDirectory = Path.GetDirectoryName(sFileName)
+                    SaveSetting("Jane Example\FenreRel", "Settings", "LastPathProjects", save1.InitialDirectory)
+                End If
+            Catch ex As Exception
+            End Try
+            ' The count goes up only when loading did not throw, so a failed load does not use up
+            ' one of the three opens.
+            iRegOpenCount += 1
+        Catch ex As Exception
+            ShowStatus("", False, True, True)
+        End Try
+    End Sub
+
+    Private Sub mnuMRU1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Call OpenMRUFile(mnuMRU1.ToolTipText)
+    End Sub 'MRU#1
+
+    Private Sub mnuMRU2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Call OpenMRUFile(mnuMRU2.ToolTipText)
+    End Sub 'MRU#2
+
+    Private Sub mnuMRU3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Call OpenMRUFile(mnuMRU3.ToolTipText)
+    End Sub 'MRU#3
+
+    Private Sub mnuMRU4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Call OpenMRUFile(mnuMRU4.ToolTipText)
+    End Sub 'MRU#4
+
+    Private Sub GroupBox1_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GroupBox1.Enter
+
+    End Sub
+
+    Private Sub mnuHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Try
+            Dim WebBrowser As New Process
+            ' The name is added only when it is longer than 2 characters.
+            WebBrowser.StartInfo.FileName = "http://www.quizbuilder.example/index.php?page=help" & IIf(Len(sRegisteredName) > 2, "&name=" & sRegisteredName, "")
+            WebBrowser.StartInfo.UseShellExecute = True
+            WebBrowser.StartInfo.WindowStyle = ProcessWindowStyle.Normal
+            WebBrowser.Start()
+            ' Close frees this Process object only, not the browser that was started.
+            WebBrowser.Close()
+        Catch ex As Exception
+            MsgBox("Unable to launch your browser to http://www.quizbuilder.example/help" & vbCrLf & vbCrLf & "Please visit http://www.quizbuilder.example/help manually to view the FenreRel Help Documentation.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "Error")
+        End Try
+    End Sub 'Launch Website
+
+    Private Sub mnuAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        With frmAbout
+            .Owner = Me
+            .ShowDialog()
+        End With
+    End Sub 'About
+
+    Private Sub mnuUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim sPostData As String = ""
+        ' The version comes from the ProductVersion of the running assembly's file.
+        sPostData &= "&v=" & System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).ProductVersion
+        sPostData &= IIf(Len(sRegisteredName) > 2, "&user=" & sRegisteredName, "")
+        sPostData &= IIf(Len(sRegisteredSerial) > 2, "&ukey=" & sRegisteredSerial, "")
+        Try
+            Dim WebBrowser As New Process
+            WebBrowser.StartInfo.FileName = "http://www.quizbuilder.example/index.php?page=update" & sPostData
+            WebBrowser.StartInfo.UseShellExecute = True
+            WebBrowser.StartInfo.WindowStyle = ProcessWindowStyle.Normal
+            WebBrowser.Start()
+            WebBrowser.Close()
+        Catch ex As Exception
+            MsgBox("Unable to launch your browser to the updater page at http://www.quizbuilder.example/" & vbCrLf & vbCrLf & "Please visit http://www.quizbuilder.example/ manually to check for the latest version.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "Error")
+        End Try
+    End Sub 'Check for Updates
+
+End Class

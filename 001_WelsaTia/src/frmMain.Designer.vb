@@ -1,0 +1,64 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lblTestName As System.Windows.Forms.Label
+    Friend WithEvents btnNext As System.Windows.Forms.Button
+    Friend WithEvents btnBack As System.Windows.Forms.Button
+    Friend WithEvents lblQ As System.Windows.Forms.Label
+    Friend WithEvents tmrTimeLimit As System.Windows.Forms.Timer
+    Friend WithEvents answer1 As System.Windows.Forms.TextBox
+    Friend WithEvents answer2 As System.Windows.Forms.TextBox
+    Friend WithEvents answer3 As System.Windows.Forms.TextBox
+    Friend WithEvents answer4 As System.Windows.Forms.TextBox
+    Friend WithEvents answer5 As System.Windows.Forms.TextBox
+    Friend WithEvents answer6 As System.Windows.Forms.TextBox
+    Friend WithEvents txtTitle As System.Windows.Forms.TextBox
+    Friend WithEvents txtQuestion As System.Windows.Forms.TextBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents correct1 As System.Windows.Forms.RadioButton
+    Friend WithEvents correct2 As System.Windows.Forms.RadioButton
+    Friend WithEvents correct3 As System.Windows.Forms.RadioButton
+    Friend WithEvents correct4 As System.Windows.Forms.RadioButton
+    Friend WithEvents correct5 As System.Windows.Forms.RadioButton
+    Friend WithEvents correct6 As System.Windows.Forms.RadioButton
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents open1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents txtImage As System.Windows.Forms.TextBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents numScore As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents numTimeout As System.Windows.Forms.NumericUpDown
+    Friend WithEvents btnSave As System.Windows.Forms.Button
+    Friend WithEvents save1 As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents cbBack As System.Windows.Forms.CheckBox
+    Friend WithEvents open2 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents btnOpen As System.Windows.Forms.Button
+    Friend WithEvents btnNew As System.Windows.Forms.Button
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents txtImage2 As System.Windows.Forms.TextBox
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents txtImage3 As System.Windows.Forms.TextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents txtDescription As System.Windows.Forms.TextBox
+    Friend WithEvents chkPW As System.Windows.Forms.CheckBox
+    Friend WithEvents txtPW As System.Windows.Forms.TextBox
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents btnLast As System.Windows.Forms.Button
+    Friend WithEvents btnFirst As System.Windows.Forms.Button
+    Friend WithEvents btnDelete As System.Windows.Forms.Button
+    Friend WithEvents btnClear As System.Windows.Forms.Button
+    Friend WithEvents txtImageFile3 As System.Windows.Forms.TextBox
+    Friend WithEvents txtImageFile2 As System.Windows.Forms.TextBox
+    Friend WithEvents txtImageFile As System.Windows.Forms.TextBox
+
+End Class

@@ -1,0 +1,323 @@
+Imports System.io
+
+Module modCSV
+    ''' <summary>
+    ''' Returns one ArrayList per row, each holding DictionaryEntry items. Keys are header names
+    ''' when line one is used as keys, otherwise column numbers. On any failure it returns an empty
+    ''' list unless bThrowExceptions is set, so an error looks the same as an empty file.
+    ''' </summary>
+    Public Function ReadCSV(ByVal sFile As String, Optional ByVal bUseLineOneAsColumnKeys As Boolean = False, Optional ByVal bSupressKeyIndexes As Boolean = False, Optional ByVal bMismatchedColumnLengthException As Boolean = False, Optional ByVal bThrowExceptions As Boolean = False) As ArrayList
+        Try
+            If System.IO.File.Exists(sFile) Then
+
+                Dim alRet As New ArrayList
+                Dim lRowCount As Long = 0
+                Dim lColumnCount As Long = 0
+
+                Dim tf As StreamReader = Nothing
+                Try
+                    Dim sReplaceQuote As String = "___~~%qt_sepchar%~~___"
+                    Dim sReplaceLineBreak As String = "___~~%nl_sepchar%~~___"
+                    Dim sReplaceComma As String = "___~~%cm_sepchar%~~___"
+
+                    tf = New StreamReader(sFile)
+                    Dim line As New ArrayList
+
+                    Dim sLine As String = ""
+                    Dim sColumns As String = ""
+                    Dim bThisColumnStart As Boolean = False
+
+                    Do Until tf.EndOfStream
+                        ' Doubled quotes are swapped for a placeholder first, so the quote
+                        ' counting below only sees quotes that open or close a field.
+                        sLine = tf.ReadLine.Replace("""""", sReplaceQuote)
+                        Dim lStartQuotesCount As Long = 0
+                        If sLine.Contains("""") And Not bThisColumnStart Then
+                            For i = 0 To sLine.Length - 1
+                                If sLine.Substring(i, 1) = """" Then
+                                    lStartQuotesCount += 1
+                                End If
+                            Next
+                            ' An even count means every quoted field closes on this line, so the
+                            ' line is complete as it stands.
+                            If lStartQuotesCount Mod 2 = 0 Then
+                                GoTo AddLine
+                            Else
+                                ' An odd count means a quoted field carries on past the line
+                                ' break. Lines are collected with a line-break placeholder until a
+                                ' later line holding a quote closes the field.
+                                bThisColumnStart = True
+                                sColumns &= IIf(sColumns = "", "", sReplaceLineBreak) & sLine
+                            End If
+                        ElseIf sLine.Contains("""") And bThisColumnStart Then
+                            For i = 0 To sLine.Length - 1
+                                If sLine.Substring(i, 1) = """" Then
+                                    lStartQuotesCount += 1
+                                End If
+                            Next
+                            ' Doubled quotes are restored here; the splitting pass below turns
+                            ' them back into the placeholder.
+                            line.Add(sColumns.Replace(sReplaceQuote, """""") & IIf(sColumns = "", "", sReplaceLineBreak) & sLine.Replace(sReplaceQuote, """"""))
+                            sColumns = ""
+                            bThisColumnStart = False
+                        ElseIf Not sLine.Contains("""") And bThisColumnStart Then
+                            sColumns &= IIf(sColumns = "", "", sReplaceLineBreak) & sLine
+                        Else
+AddLine:
+                            line.Add(sLine.Replace(sReplaceQuote, """"""))
+                            bThisColumnStart = False
+                        End If
+                    Loop
+
+                    Dim alColumnKeys As ArrayList = Nothing
+
+                    For Each s As String In line
+                        Dim sCheck As String = s
+
+                        ' Splitting on quote characters makes quoted and unquoted text alternate.
+                        ' Empty pieces are dropped, so text like "x","y" gives x, comma, y.
+                        Dim iSSplit As String() = sCheck.Replace("""""", sReplaceQuote).Split("""".ToCharArray(), StringSplitOptions.RemoveEmptyEntries)
+
+                        ' A line with no quotes skips this pass and is split on every comma.
+                        If iSSplit.Length > 1 Then
+                            sCheck = ""
+
+                            Dim lQCount As Integer = 0
+
+                            For j = 0 To iSSplit.Length - 1
+                                lQCount += 1
+                                Dim sCheckPiece As String = iSSplit(j)
+
+                                ' A piece that is only a comma lies between two quoted fields and
+                                ' is dropped, because the join adds the separator again.
+                                If lQCount Mod 2 = 0 And sCheckPiece = "," Then
+                                    Continue For
+                                End If
+
+                                Dim bOnlyCommas As Boolean = True
+                                For k = 0 To sCheckPiece.Length - 1
+                                    If sCheckPiece.Substring(k, 1) <> "," Then
+                                        bOnlyCommas = False
+                                        Exit For
+                                    End If
+                                Next
+                                If lQCount Mod 2 = 0 And sCheckPiece <> "," Then
+                                    bOnlyCommas = True
+                                End If
+                                ' One leading and one trailing comma are removed because the join
+                                ' supplies them. For example, "a," becomes "a".
+                                If sCheckPiece.StartsWith(",") Then
+                                    sCheckPiece = sCheckPiece.Substring(1)
+                                End If
+                                If sCheckPiece.EndsWith(",") Then
+                                    sCheckPiece = sCheckPiece.Substring(0, sCheckPiece.Length - 1)
+                                End If
+
+                                ' Commas in pieces that aren't all commas become the comma
+                                ' placeholder, so the split at the next comma only cuts between
+                                ' fields.
+                                sCheck &= IIf(sCheck = "", "", ",") & IIf(bOnlyCommas = False, sCheckPiece.Replace(",", sReplaceComma), sCheckPiece)
+
+
+                            Next
+                        End If
+
+                        Dim lColCount As Long = 0
+
+                        lRowCount += 1
+                        Dim alRow As New ArrayList
+                        Dim alColumns As New ArrayList
+
+                        sCheck = sCheck.Replace("""""", sReplaceQuote)
+                        Dim cols() As String = sCheck.Split(",")
+
+                        For Each c As String In cols
+
+                            alColumns.Add(c)
+
+                        Next
+
+                        ' The expected width comes from the first line, including a header line.
+                        If bMismatchedColumnLengthException = True Then
+                            If lRowCount = 1 Then
+                                lColumnCount = alColumns.Count
+                            Else
+                                If alColumns.Count <> lColumnCount Then
+                                    Throw New Exception("Column count mismatch!")
+                                End If
+                            End If
+                        End If
+
+                        If bUseLineOneAsColumnKeys = True And lRowCount = 1 Then
+                            alColumnKeys = New ArrayList
+                            For Each c As String In alColumns
+                                ' Header names must be unique, or the read fails.
+                                If alColumnKeys.Contains(Trim(c)) Then
+                                    Throw New Exception("Duplicate column header!")
+                                Else
+                                    alColumnKeys.Add(Trim(c.Replace("""", "").Replace(sReplaceQuote, """").Replace(sReplaceLineBreak, vbCrLf)))
+                                End If
+                            Next
+                        ElseIf bUseLineOneAsColumnKeys = True And lRowCount > 1 Then
+
+
+                            ' DictionaryEntry is a structure, so each Add stores a copy and
+                            ' reusing one variable is fine.
+                            Dim dicValues As New DictionaryEntry
+
+                            For Each c As String In alColumns
+                                ' A row wider than the header throws. A narrower row is accepted
+                                ' with fewer entries.
+                                If lColCount >= alColumnKeys.Count Then
+                                    Throw New Exception("Column count mismatch!")
+                                End If
+                                dicValues.Key = alColumnKeys.Item(lColCount).ToString.Replace(sReplaceComma, ",")
+                                dicValues.Value = c.Replace("""", "").Replace(sReplaceQuote, """").Replace(sReplaceLineBreak, vbCrLf).Replace(sReplaceComma, ",")
+                                lColCount += 1
+                                alRow.Add(dicValues)
+                            Next
+
+                        Else
+
+                            Dim dicValue As New DictionaryEntry
+
+                            For Each c As String In alColumns
+                                lColCount += 1
+                                ' Keys are 1-based column numbers, or empty strings when
+                                ' suppressed.
+                                dicValue.Key = IIf(bSupressKeyIndexes = False, lColCount, "")
+                                dicValue.Value = c.Replace("""", "").Replace(sReplaceQuote, """").Replace(sReplaceLineBreak, vbCrLf).Replace(sReplaceComma, ",")
+                                alRow.Add(dicValue)
+                            Next
+
+                        End If
+
+                        ' The header line itself is never returned as a row.
+                        If (bUseLineOneAsColumnKeys = True And lRowCount > 1) Or bUseLineOneAsColumnKeys = False Then
+                            alRet.Add(alRow)
+                        End If
+                    Next
+
+                    Return alRet
+
+                Catch ex As Exception
+                    ' Only the message is kept, so callers see a plain Exception whatever the
+                    ' cause.
+                    Throw New Exception(ex.Message)
+                Finally
+                    If Not tf Is Nothing Then
+                        tf.Close()
+                    End If
+                End Try
+            Else
+                Throw New FileNotFoundException("Source CSV file not found!", sFile)
+            End If
+
+        Catch ex As Exception
+            If bThrowExceptions Then
+                Throw
+            Else
+                Return New ArrayList
+            End If
+        End Try
+
+    End Function
+
+    ''' <summary>
+    ''' Writes rows of DictionaryEntry values. It returns True on success, and False on failure
+    ''' unless bThrowExceptions is set. Every row must be an ArrayList.
+    ''' </summary>
+    Public Function WriteCSV(ByVal sFile As String, ByVal alValues As ArrayList, Optional ByVal bUseKeysAsColumnHeaders As Boolean = False, Optional ByVal bQuoteAll As Boolean = True, Optional ByVal bThrowExceptions As Boolean = False) As Boolean
+
+        Dim lRowCount As Long = 0
+        Dim sw As StreamWriter = Nothing
+
+        Try
+
+            Dim bAddedHeaderDummy As Boolean = False
+
+            sw = New StreamWriter(sFile)
+            ' A lone row is added to the caller's list a second time, so it can supply both the
+            ' header line and the data line.
+            If alValues.Count = 1 And bUseKeysAsColumnHeaders Then
+                alValues.Add(alValues.Item(0))
+                bAddedHeaderDummy = True
+            End If
+            For Each al As Object In alValues
+
+                If al.GetType Is GetType(ArrayList) Then
+                    Dim i As System.Collections.DictionaryEntry
+                    Dim sTempLineString As String = ""
+                    Dim alTempRowArray As New ArrayList
+
+                    lRowCount += 1
+
+                    If bUseKeysAsColumnHeaders And lRowCount = 1 Then
+                        Dim lKeyCount As Long = 0
+                        For Each i In CType(al, ArrayList)
+                            lKeyCount += 1
+                            ' A missing key is written as its 1-based position.
+                            alTempRowArray.Add(IIf(i.Key Is Nothing, lKeyCount.ToString, i.Key))
+                        Next
+                        For Each s As String In alTempRowArray
+                            ' Quotes inside a value are doubled. For example, a"b is written as
+                            ' "a""b".
+                            sTempLineString &= IIf(sTempLineString = "", "", ",") & IIf(s.Contains(" ") Or s.Contains(",") Or s.Contains(""""), """" & s.Replace("""", """""") & """", s)
+                        Next
+                        If Trim(sTempLineString) <> "" Then
+                            ' The last line gets no trailing line break.
+                            If lRowCount < alValues.Count Then
+                                sw.WriteLine(sTempLineString)
+                            Else
+                                sw.Write(sTempLineString)
+                            End If
+                        End If
+                        sTempLineString = ""
+                        alTempRowArray.Clear()
+                    End If
+
+                    For Each i In CType(al, ArrayList)
+                        alTempRowArray.Add(i.Value)
+                    Next
+                    For Each s As String In alTempRowArray
+                        ' With bQuoteAll set, every non-empty value is quoted. Empty values stay
+                        ' bare.
+                        sTempLineString &= IIf(sTempLineString = "", "", ",") & IIf(s.Contains(" ") Or s.Contains(",") Or s.Contains("""") Or s.Contains(Chr(13)) Or s.Contains(Chr(10)) Or (bQuoteAll = True And s <> ""), """" & s.Replace("""", """""") & """", s)
+                    Next
+                    ' A row that produces a blank line writes nothing.
+                    If Trim(sTempLineString) <> "" Then
+                        If lRowCount < alValues.Count Then
+                            ' After the header, the duplicated row is written once and the loop
+                            ' stops before writing it again.
+                            If bUseKeysAsColumnHeaders = True And bAddedHeaderDummy = True Then
+                                sw.Write(sTempLineString)
+                                Exit For
+                            Else
+                                sw.WriteLine(sTempLineString)
+                            End If
+                        Else
+                            sw.Write(sTempLineString)
+                        End If
+                    End If
+                Else
+                    Throw New Exception("Incompatible data type!")
+                End If
+            Next
+
+        Catch ex As Exception
+            If bThrowExceptions Then
+                Throw
+            Else
+                Return False
+            End If
+        Finally
+            If Not sw Is Nothing Then
+                sw.Close()
+            End If
+        End Try
+
+        Return True
+
+    End Function
+
+End Module

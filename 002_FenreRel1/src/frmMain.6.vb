@@ -1,0 +1,1042 @@
+Imports System.IO
+Imports ICSharpCode.SharpZipLib.Zip
+Imports Microsoft.Win32
+
+Partial Public Class frmMain
+    Inherits System.Windows.Forms.Form
+
+#Region " LoadQuestions() "
+    Public Function LoadQuestions(ByVal sFileName As String) As Boolean
+
+        Dim bIsValid As Boolean
+        Dim q As Integer
+        Dim arQuestions As ArrayList, arAnswer1 As ArrayList, arAnswer2 As ArrayList, arAnswer3 As ArrayList, arAnswer4 As ArrayList, arAnswer5 As ArrayList, arAnswer6 As ArrayList
+        Dim sQUESTIONS() As String, sANSWER1() As String, sANSWER2() As String, sANSWER3() As String, sANSWER4() As String, sANSWER5() As String, sANSWER6() As String
+        Dim iCORRECT() As Integer, sCORRECTDESC() As String, sIMAGE() As String
+        Dim iCORRECTTEMP() As Integer
+        Dim sIMAGE2() As String, sIMAGE3() As String
+        Dim iCounter As Object, qCounter As Object
+        Dim arCorrectAnswers As ArrayList, arDescriptions As ArrayList, arImages As ArrayList, arImages2 As ArrayList, arImages3 As ArrayList
+        Dim bFoundAdditionalAnswers As Boolean
+        Dim bFoundAdditionalImages As Boolean
+        Dim sAuthUserTemp As String = sFileName
+        Dim oIniFile As IniFile
+        Dim bResult As Boolean
+
+        '// Do not try and fool with testers that have been cancelled.
+        bShownStatus = False
+        bUnregistered = False
+        sAuthor = ""
+        sLimitations = ""
+
+        ShowStatus("Loading Quiz Package", True, True, True, False)
+        ' DoEvents lets the status display paint before extraction blocks the form.
+        System.Windows.Forms.Application.DoEvents()
+
+        Dim sIniFileData As String
+
+        Dim strReader As New StreamReader(sFileName)
+        sIniFileData = strReader.ReadToEnd
+        strReader.Close()
+
+        Dim sTempLocation As Object
+
+        ' GetTempFileName creates an empty file with a unique name. Deleting it and reusing the
+        ' name as a folder gives a fresh extraction directory. The trailing backslash lets later
+        ' code append file names directly.
+        sTempLocation = Path.GetTempFileName
+        File.Delete(sTempLocation)
+        sTempLocation = sTempLocation & "\"
+        Directory.CreateDirectory(sTempLocation)
+
+        Try
+
+            Dim zf As ICSharpCode.SharpZipLib.Zip.ZipFile = New ICSharpCode.SharpZipLib.Zip.ZipFile(sFileName)
+            Try
+                zf.Password = Encoder("2f732f263e3d6f4b3bdeff89419d3ddc7efc8aaab0b8f1f0b61be829f3a7700b728335cdcc238fb1271d1e94", True, 0, True, True, False)
+                Dim sExtractRoot As String = Path.GetFullPath(CStr(sTempLocation))
+                For Each zEntry As ICSharpCode.SharpZipLib.Zip.ZipEntry In zf
+                    ' Each entry name is resolved to a full path first. A name such as "..\..\x"
+                    ' resolves outside the extraction root and is skipped instead of written.
+                    Dim sTarget As String = Path.GetFullPath(Path.Combine(sExtractRoot, zEntry.Name))
+                    If Not sTarget.StartsWith(sExtractRoot, StringComparison.OrdinalIgnoreCase) Then
+                        Continue For
+                    End If
+                    If zEntry.IsDirectory Then
+                        Directory.CreateDirectory(sTarget)
+                    ElseIf zEntry.IsFile Then
+                        ' File entries can arrive without a directory entry before them, so each
+                        ' file creates its own parent folder.
+                        Directory.CreateDirectory(Path.GetDirectoryName(sTarget))
+                        Using zInput As Stream = zf.GetInputStream(zEntry)
+                            Using zOutput As FileStream = File.Create(sTarget)
+                                zInput.CopyTo(zOutput)
+                            End Using
+                        End Using
+                    End If
+                Next
+            Finally
+                ' The archive is closed even when an entry fails to extract.
+                zf.Close()
+            End Try
+            Me.Cursor = Cursors.Default
+
+            ' The extracted package text lives in eztester.eztest, and sQuestionFileName keeps
+            ' pointing at it.
+            sFileName = sTempLocation & "eztester.eztest"
+            sTemporaryPath = sTempLocation
+
+            sQuestionFileName = sFileName
+
+            Dim stReader As New StreamReader(sQuestionFileName)
+            sIniFileData = stReader.ReadToEnd
+            stReader.Close()
+
+        Catch ex As Exception
+
+            ShowStatus("", False, True, True, False)
+
+        End Try
+
+        Dim sThisData As String = ""
+        Dim sIniData As String
+        Dim bIsZipped As Boolean = False
+
+        arCorrectAnswers = New ArrayList
+        arQuestions = New ArrayList
+        arDescriptions = New ArrayList
+        arAnswer1 = New ArrayList
+        arAnswer2 = New ArrayList
+        arAnswer3 = New ArrayList
+        arAnswer4 = New ArrayList
+        arAnswer5 = New ArrayList
+        arAnswer6 = New ArrayList
+        arImages = New ArrayList
+        arImages2 = New ArrayList
+        arImages3 = New ArrayList
+
+        ' This prefix marks the zipped format. Its questions live in the serialized eztester.ezq
+        ' table rather than in question sections.
+        If sIniFileData.StartsWith("~ezqt103~~") Then
+
+            bIsZipped = True
+
+            If File.Exists(sTempLocation & "eztester.ezq") Then
+
+                Dim sHashtable As New Hashtable
+                Dim oReadStream As New FileStream(sTempLocation & "eztester.ezq", FileMode.Open)
+                Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+                ' The binder limits which types the table may contain. Any other type throws out
+                ' of Deserialize.
+                formatter.Binder = New QuizPackageBinder()
+                sHashtable = formatter.Deserialize(oReadStream)
+                oReadStream.Close()
+
+                arCorrectAnswers = sHashtable.Item("aCorrectAnswers")
+                arQuestions = sHashtable.Item("aQuestions")
+                arDescriptions = sHashtable.Item("aDescriptions")
+                arAnswer1 = sHashtable.Item("aAnswer1")
+                arAnswer2 = sHashtable.Item("aAnswer2")
+                arAnswer3 = sHashtable.Item("aAnswer3")
+                arAnswer4 = sHashtable.Item("aAnswer4")
+                arAnswer5 = sHashtable.Item("aAnswer5")
+                arAnswer6 = sHashtable.Item("aAnswer6")
+                arImages = sHashtable.Item("aImages")
+                arImages2 = sHashtable.Item("aImages2")
+                arImages3 = sHashtable.Item("aImages3")
+
+            End If
+
+        End If
+
+        ' Decoding is tried with the fifth Encoder argument True, then False. A result only counts
+        ' when it begins with "tester:".
+        sThisData = Encoder(sIniFileData, True, 0, True, True, bIsZipped)
+
+        If Not Mid(sThisData, 1, Len("tester:")) = "tester:" Then
+            sThisData = Encoder(sIniFileData, True, 0, True, False, bIsZipped)
+        End If
+
+        If Mid(sThisData, 1, Len("tester:")) = "tester:" Then
+            ' The count argument 1 strips only the leading "tester:", so the same text later in
+            ' the data stays. sFileName then points to the decoded copy, which IniFile reads
+            ' instead.
+            sIniFileData = Replace(sThisData, "tester:", "", , 1)
+            sTempFileName = Path.GetTempFileName
+            Dim swWriter As New StreamWriter(sTempFileName)
+            swWriter.WriteLine(sIniFileData)
+            swWriter.Flush()
+            swWriter.Close()
+            sFileName = sTempFileName
+        End If
+
+        bIsValid = False
+
+        ' Each line of this text is a fragment that must appear somewhere in the file for the XML
+        ' layout to count. Zipped packages drop the question fragments, since their questions come
+        ' from the serialized table.
+        sIniData = "<?xml version=" & Chr(34) & vbNewLine & _
+                   "<sections>" & vbNewLine & _
+                   "<section name=" & Chr(34) & vbNewLine & _
+                   "<item key=" & Chr(34) & vbNewLine & _
+                   "value=" & Chr(34) & vbNewLine & _
+                   "/>" & vbNewLine & _
+                   "ezqt" & vbNewLine & _
+                   Chr(34) & "title" & Chr(34) & vbNewLine & _
+                   IIf(bIsZipped = False, "question" & vbNewLine & _
+                   Chr(34) & "question1" & Chr(34) & vbNewLine & _
+                   Chr(34) & "answer1" & Chr(34) & vbNewLine & _
+                   Chr(34) & "answer2" & Chr(34) & vbNewLine, "") & _
+                   "</section>" & vbNewLine & _
+                   "</sections>"
+
+        ' This is the older INI layout. Every fragment must be present, so such a file needs at
+        ' least [question1] with two answers and a [question2] header.
+        Dim sOldIniData As String = "[ezqt]" & vbNewLine & _
+                                    "title=" & vbNewLine & _
+                                    "[question1]" & vbNewLine & _
+                                    "answer1=" & vbNewLine & _
+                                    "answer2=" & vbNewLine & _
+                                    "[question2]"
+
+        Try
+
+            Dim srTest As New StreamReader(sFileName)
+            Dim sFileContent As String = srTest.ReadToEnd()
+            srTest.Close()
+
+            Dim sLines() As String = Split(sIniData, vbNewLine)
+            Dim bGoodFile As Boolean = True
+            Dim sLineToCheck As String
+
+            For Each sLineToCheck In sLines
+                If InStr(sFileContent, sLineToCheck) = 0 Then
+                    bGoodFile = False
+                End If
+            Next
+
+            If bGoodFile = False Then
+
+                Dim sOldLines() As String = Split(sOldIniData, vbNewLine)
+                Dim sOldGoodFile As Boolean = True
+                Dim sOldLineToCheck As String
+
+                For Each sOldLineToCheck In sOldLines
+                    If InStr(sFileContent, sOldLineToCheck) = 0 Then
+                        sOldGoodFile = False
+                    End If
+                Next
+
+                If sOldGoodFile = True Then
+                    bIsValid = True
+                End If
+
+            Else
+                bIsValid = True
+            End If
+
+        Catch exErrorTestProcessingInitFile As Exception
+
+        End Try
+
+        '// If the program is trying to load a pre-version 1.0.0.0 package, won't have the internal db
+        If bIsZipped = True Then
+
+            ' A zipped package without its eztester.ezq table is rejected even when the text
+            ' checks passed.
+            If Not File.Exists(sTempLocation & "eztester.ezq") Then
+                bIsValid = False
+            End If
+
+        End If
+
+        '// If not a FenreRel Quiz Package
+        If bIsValid = False Then
+
+            '// Inform the user of the file being invalid.
+            HideEverything()
+            ShowStatus("", False, True, True, False)
+            MsgBox("The FenreRel Quiz Package File You Selected Is Invalid!", MsgBoxStyle.Critical, "FenreRel - Invalid File Selected!")
+            Try
+                ' The recursive delete runs only when loading moved away from the selected file
+                ' and the folder lies under the user's temp path.
+                If sFileName <> sAuthUserTemp And InStr(LCase(sTempLocation), LCase(Path.GetTempPath.ToString)) > 0 Then
+                    Directory.Delete(sTempLocation, True)
+                End If
+
+            Catch ex As Exception
+            End Try
+
+            Return False
+
+        End If
+
+        oIniFile = New IniFile(sFileName)
+        '// Keeps track of the version for this quiz package, if it can not determine the 
+        '// package version an error will occur, the user will be prompted if they want
+        '// to continue loading the file or cancel.
+        sQuizPackageVersion = Trim(oIniFile.GetString("ezqt", "version", ""))
+
+        If sQuizPackageVersion = "" Then
+
+            ShowStatus("", False, True, True, False)
+            If MsgBox("Unable to detect FenreRel Quiz Package Version." & vbNewLine & vbNewLine & _
+                      "FenreRel may have trouble opening this Quiz Package." & vbNewLine & vbNewLine & _
+                      "Continue loading Quiz Package?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "FenreRel - Continue Loading Quiz Package?") = MsgBoxResult.No Then
+
+                '// Clean out temporary files.
+                Try
+                    If InStr(LCase(sTempLocation), LCase(Path.GetTempPath.ToString)) > 0 Then
+                        Directory.Delete(sTempLocation, True)
+                    End If
+                Catch ex As Exception
+                End Try
+
+                Return False
+
+            End If
+
+        Else
+
+            Try
+
+                ' Dots are stripped and the digits are compared as one number. "1.0.1" becomes 101
+                ' and is compared with the current version handled the same way.
+                Dim sVersion As String = Replace(sQuizPackageVersion, ".", "")
+
+                If IsNumeric(sVersion) Then
+
+                    ' Answering Yes to any of these version prompts continues loading as normal.
+                    If CDbl(sVersion) > Val(Replace(sPackageCurrentVersion, ".", "")) Then
+
+                        ShowStatus("", False, True, True, False)
+                        If MsgBox("FenreRel may have trouble opening this Quiz Package since the version is newer than the expected " & sPackageCurrentVersion & "." & vbNewLine & vbNewLine & _
+                                  "Continue loading Quiz Package?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "FenreRel - Continue Loading Quiz Package?") = MsgBoxResult.No Then
+
+                            '// Clean out temporary files
+                            Try
+                                If InStr(LCase(sTempLocation), LCase(Path.GetTempPath.ToString)) > 0 Then
+                                    Directory.Delete(sTempLocation, True)
+                                End If
+                            Catch ex As Exception
+                            End Try
+
+                            ' Every GoTo results sets bResult to False first, so that exit always
+                            ' reports failure.
+                            bResult = False
+                            GoTo results
+
+                        End If
+
+                    End If
+
+                Else
+
+                    ShowStatus("", False, True, True, False)
+                    If MsgBox("Unable to detect FenreRel Quiz Package Version." & vbNewLine & vbNewLine & _
+                              "FenreRel may have trouble opening this Quiz Package." & vbNewLine & vbNewLine & _
+                              "Continue loading Quiz Package?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "FenreRel - Continue Loading Quiz Package?") = MsgBoxResult.No Then
+
+                        '// Clean out temporary files.
+                        Try
+                            If InStr(LCase(sTempLocation), LCase(Path.GetTempPath.ToString)) > 0 Then
+                                Directory.Delete(sTempLocation, True)
+                            End If
+                        Catch ex As Exception
+                        End Try
+
+                        bResult = False
+                        GoTo results
+
+                    End If
+
+                End If
+
+            Catch ex As Exception
+
+                ShowStatus("", False, True, True, False)
+                If MsgBox("Unable to detect FenreRel Quiz Package Version." & vbNewLine & vbNewLine & _
+                          "FenreRel may have trouble opening this Quiz Package." & vbNewLine & vbNewLine & _
+                          "Continue loading Quiz Package?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "FenreRel - Continue Loading Quiz Package?") = MsgBoxResult.No Then
+
+                    '// Clean out temporary files.
+                    Try
+                        If InStr(LCase(sTempLocation), LCase(Path.GetTempPath.ToString)) > 0 Then
+                            Directory.Delete(sTempLocation, True)
+                        End If
+                    Catch exerror As Exception
+                    End Try
+
+                    bResult = False
+                    GoTo results
+
+                End If
+
+            End Try
+
+        End If
+
+        ' Only INI packages need question1 here. Zipped packages take their questions from the
+        ' table.
+        If Trim(oIniFile.GetString("question1", "question", "")) = "" And Not bIsZipped = True Then
+
+            '// Inform the user of the file being invalid.
+            ShowStatus("", False, True, True, False)
+            MsgBox("The FenreRel Quiz Package File You Selected Is Invalid!", MsgBoxStyle.Critical, "FenreRel - Invalid File Selected!")
+            '// Clean out temporary files.
+            Try
+                If InStr(LCase(sTempLocation), LCase(Path.GetTempPath.ToString)) > 0 Then
+                    Directory.Delete(sTempLocation, True)
+                End If
+            Catch ex As Exception
+            End Try
+
+            Return False
+
+        End If
+
+        ' bTrulyUnregistered is set only by the package's own marker, never by bForceTrialBuilder.
+        ' The password and upload rules below depend on that difference.
+        If InStr(LCase(oIniFile.GetString("ezqt", "other", "")), "builder=unregistered") > 0 Or bForceTrialBuilder = True Then
+
+            bUnregistered = True
+
+            If InStr(LCase(oIniFile.GetString("ezqt", "other", "")), "builder=unregistered") > 0 Then
+                bTrulyUnregistered = True
+            End If
+
+            Try
+                Dim sValues As String
+                Dim q1 As String
+                Dim q15() As String
+
+                ' Escaped "\\" and "\;" are swapped for placeholders before splitting on ";", then
+                ' restored. So "author=A\;B;x=1" yields author "A;B". Backslash pairs are replaced
+                ' first, so "\\;" stays a literal backslash followed by a separator.
+                sValues = oIniFile.GetString("ezqt", "other", "").Replace("\\", "~%__sl_sep__%~").Replace("\;", "~%__sc_sep__%~")
+                q15 = sValues.Split(";")
+
+                If q15.Length > 0 Then
+
+                    For Each q1 In q15
+
+                        If q1.ToLower.StartsWith("author=") Then
+                            sAuthor = Trim(Replace(q1, "author=", "", , , CompareMethod.Text).Replace("~%__sl_sep__%~", "\").Replace("~%__sc_sep__%~", ";"))
+                        End If
+
+                    Next
+
+                End If
+
+            Catch ex As Exception
+
+                sAuthor = ""
+
+            End Try
+
+        End If
+
+        '// if there is a GUID connected with the FenreRel Package then 
+        '// check to see if the user should be using it, zero is unlimited
+        '// attempts.
+        If Len(Trim(oIniFile.GetString("ezqt", "guid", ""))) = 36 Then
+
+            sGUID = Trim(oIniFile.GetString("ezqt", "guid", ""))
+            Try
+
+                ' Limits apply only when limitattempts is "yes", the limit is above zero and the
+                ' package isn't a trial. Missing, zero or negative limits mean unlimited attempts.
+                If LCase(Trim(oIniFile.GetString("quiz", "limitattempts", "no"))) = "yes" And Not bUnregistered Then
+
+                    Dim sAttemptLimit As String = Trim(oIniFile.GetString("quiz", "attemptlimit", "-1"))
+                    If IsNumeric(sAttemptLimit) Then
+
+                        If Val(sAttemptLimit) > 0 Then
+
+                            Dim oRegistry As RegistryKey
+                            ' Each stored value under this GUID's Results key counts as one
+                            ' earlier attempt. When the key doesn't exist, OpenSubKey returns
+                            ' Nothing, the exception is swallowed below and loading continues.
+                            oRegistry = Registry.CurrentUser.OpenSubKey("SOFTWARE\VB and VBA Program Settings\Alex Sample\FenreRel\Results\" & sGUID, False)
+
+                            If oRegistry.ValueCount >= Val(sAttemptLimit) Then
+
+                                ShowStatus("", False, True, True, False)
+                                ' A limit of 1 reads "1 time" and larger limits read "times".
+                                MsgBox("This FenreRel quiz can only be completed " & Val(sAttemptLimit).ToString() & " time" & IIf(Val(sAttemptLimit) > 1, "s", "") & " and you have already exceeded this limit!", MsgBoxStyle.Exclamation, "FenreRel - Quiz Already Taken")
+                                bResult = False
+                                GoTo results
+
+                            End If
+
+                        End If
+
+                    End If
+
+                End If
+
+            Catch ex As Exception
+            End Try
+
+        End If
+
+        Try
+
+            ' The password is the file name of the .ezu file. Only exactly one such file (UBound
+            ' 0) marks the package as protected. With no .ezu file UBound is -1 and no prompt
+            ' appears.
+            Dim sQuizPassword As String() = Directory.GetFiles(sTempLocation, "*.ezu")
+
+            If UBound(sQuizPassword) = 0 And bUnregistered = True And bTrulyUnregistered Then
+                sLimitations = sLimitations & IIf(Not sLimitations = "", vbNewLine, "") & " - Password Protection"
+            End If
+
+            ' Packages marked unregistered by the package itself skip the prompt and list the
+            ' protection as a limitation. A trial forced only by bForceTrialBuilder still asks for
+            ' the password.
+            If UBound(sQuizPassword) = 0 And (bUnregistered = False Or bTrulyUnregistered = False) Then
+
+                Dim sCurrentPassword As String
+                Dim bChanged As Object
+
+                ' The stored password is upper-cased and trimmed before comparison.
+                sCurrentPassword = UCase(Trim(Path.GetFileNameWithoutExtension(sQuizPassword(0))))
+
+                Dim iAttempts As Integer = 0
+                Dim sCurrentAttemptPassword As String = ""
+
+PasswordAgain:
+
+                ' The last entry is offered again as default text. iAttempts selects between the
+                ' first prompt and the retry message.
+                sCurrentAttemptPassword = InputBox("This FenreRel Quiz Package is password protected." & vbNewLine & vbNewLine & IIf(iAttempts = 0, "Please enter the password below to continue", "Invalid Password! Please try again."), "FenreRel - Quick Package Password Required", sCurrentAttemptPassword)
+
+                ' Cancel also returns an empty string, so it ends loading the same way as a blank
+                ' entry.
+                If sCurrentAttemptPassword = "" Then
+
+                    Try
+                        If InStr(LCase(sTempLocation), LCase(Path.GetTempPath.ToString)) > 0 Then
+                            Directory.Delete(sTempLocation, True)
+                        End If
+                    Catch ex As Exception
+                    End Try
+
+                    ShowStatus("", False, True, True, False)
+                    bChanged = False
+
+                    MsgBox("A password is required to open this Quiz Package", MsgBoxStyle.Exclamation, "FenreRel - Password Required!")
+
+                    Try
+                        If InStr(LCase(sTempLocation), LCase(Path.GetTempPath.ToString)) > 0 Then
+                            Directory.Delete(sTempLocation, True)
+                        End If
+                    Catch ex As Exception
+                    End Try
+
+                    bResult = False
+                    GoTo results
+
+                Else
+
+                    ' The attempt is counted before the check, so the third wrong entry closes the
+                    ' package.
+                    iAttempts = iAttempts + 1
+
+                    Dim sNewAttempt As String = ("jagmKrjWf/19zW/m7pc5yQ==")
+
+                    If Not sCurrentAttemptPassword = Encoder(sCurrentPassword, True, 0, True, True, False) And Not GenerateHash(Encoder(sCurrentAttemptPassword, False, 0, True, True, False)) = sNewAttempt Then
+
+                        If iAttempts < 3 Then
+                            GoTo PasswordAgain
+                        Else
+
+                            ShowStatus("", False, True, True, False)
+                            MsgBox("Too many invalid password attempts! This Quiz Package will not be opened.", MsgBoxStyle.Exclamation, "FenreRel - Invalid Password!")
+
+                            Try
+                                If InStr(LCase(sTempLocation), LCase(Path.GetTempPath.ToString)) > 0 Then
+                                    Directory.Delete(sTempLocation, True)
+                                End If
+                            Catch ex As Exception
+                            End Try
+
+                            bChanged = False
+
+                            bResult = False
+                            GoTo results
+
+                        End If
+
+                    End If
+
+                End If
+
+            End If
+
+        Catch ex As Exception
+        End Try
+
+        '// Keep track of the Original File Name that was created for the package
+        '// Can be used to upload the information to the server later.
+        If Not Trim(oIniFile.GetString("ezqt", "originalfilename", "")) = "" Then
+            sOriginalFileName = Trim(oIniFile.GetString("ezqt", "originalfilename", "Unknown"))
+        End If
+
+        '// Keep track of the date that the package was created.
+        '// Can be used to upload the information to the server later.
+        If Not Trim(oIniFile.GetString("ezqt", "date", "")) = "" Then
+            sDateCreated = Trim(oIniFile.GetString("ezqt", "date", "Unknown"))
+        End If
+
+        '// Keep track of the author of the question package (displayed at the
+        '// end of the quiz).
+        If Not Trim(oIniFile.GetString("ezqt", "author", "")) = "" Then
+            sPackageAuthor = Trim(oIniFile.GetString("ezqt", "author", "Unknown"))
+        End If
+
+        '// Keep track of the authenication user that can access the repository
+        '// and upload/delete files.  If this is not changed, there will be no
+        '// access allowed to upload files to the repository.
+        If Not Trim(oIniFile.GetString("ezqt", "authuser", "")) = "" Then
+            sAuthUser = Trim(oIniFile.GetString("ezqt", "authuser", ""))
+        End If
+
+        '// Keep track of the authenication key that must validate when uploading
+        '// files to the repository.  This key must be 32 characters, if not valid
+        '// it will be blank and modifications/uploads to the repository can not
+        '// be made.
+        If Trim(oIniFile.GetString("ezqt", "upload", "no")) = "yes" Then
+
+            If bUnregistered = False Then
+
+                If Not sAuthUser = "" Then
+                    If Not Trim(oIniFile.GetString("ezqt", "authkey", "")) = "" Then
+
+                        sAuthKey = Trim(oIniFile.GetString("ezqt", "authkey", "Unknown"))
+                        ' Only a 32-character key enables results XML. Any other length clears the
+                        ' key, so uploads stay off.
+                        If Len(sAuthKey) = 32 Then
+                            bGenerateResultsXML = True
+                        Else
+                            sAuthKey = ""
+                        End If
+
+                    End If
+                End If
+
+            Else
+
+                sLimitations = sLimitations & IIf(Not sLimitations = "", vbNewLine, "") & " - Uploading Results"
+
+            End If
+
+        End If
+
+        lblTestName.Text = " " & oIniFile.GetString("quiz", "title", "") & " "
+        lblTitle2.Text = " " & oIniFile.GetString("quiz", "title", "") & " "
+
+        Try
+
+            lblQuizDescription.Top = lblTitle2.Top + lblTitle2.Height + 2
+            ' The description fills from just under the title to 12 pixels above the button's top
+            ' when the button is centred. For example, a panel of 400, a button of 30 and a top of
+            ' 60 give 200 - 15 - 12 - 60 = 113.
+            lblQuizDescription.Height = (Panel1.Height / 2) - (btnBegin.Height / 2) - 12 - lblQuizDescription.Top
+            lblQuizDescription.Text = oIniFile.GetString("quiz", "description", "")
+            lblQuizDescription.Visible = True
+
+        Catch ex As Exception
+        End Try
+
+        If LCase(oIniFile.GetString("quiz", "alphalist", "no")) = "yes" Then
+            bAlphaList = True
+        End If
+
+        Try
+
+            If bAlphaList Then
+
+                ' Each label widens by 4 while its text box moves right and narrows by 4, so the
+                ' box's right edge stays put.
+                answer1.Text = AlphaConvert("1") & ".)"
+                answer1.Width = answer1.Width + 4
+                txtAnswer1.Left = txtAnswer1.Left + 4
+                txtAnswer1.Width = txtAnswer1.Width - 4
+
+                answer2.Text = AlphaConvert("2") & ".)"
+                answer2.Width = answer2.Width + 4
+                txtAnswer2.Left = txtAnswer2.Left + 4
+                txtAnswer2.Width = txtAnswer2.Width - 4
+
+                answer3.Text = AlphaConvert("3") & ".)"
+                answer3.Width = answer3.Width + 4
+                txtAnswer3.Left = txtAnswer3.Left + 4
+                txtAnswer3.Width = txtAnswer3.Width - 4
+
+                answer4.Text = AlphaConvert("4") & ".)"
+                answer4.Width = answer4.Width + 4
+                txtAnswer4.Left = txtAnswer4.Left + 4
+                txtAnswer4.Width = txtAnswer4.Width - 4
+
+                answer5.Text = AlphaConvert("5") & ".)"
+                answer5.Width = answer5.Width + 4
+                txtAnswer5.Left = txtAnswer5.Left + 4
+                txtAnswer5.Width = txtAnswer5.Width - 4
+
+                answer6.Text = AlphaConvert("6") & ".)"
+                answer6.Width = answer6.Width + 4
+                txtAnswer6.Left = txtAnswer6.Left + 4
+                txtAnswer6.Width = txtAnswer6.Width - 4
+
+            End If
+
+        Catch ex As Exception
+        End Try
+
+        '// Load the time limit for the test.
+        iTimeLimit = Int(Val(oIniFile.GetString("quiz", "time", "0")))
+        '// Load the passing mark as set by the quiz builder
+        iPassMark = Int(Val(oIniFile.GetString("quiz", "pass", "0")))
+
+        ' Trial packages always run without a time limit.
+        If bUnregistered = True And iTimeLimit > 0 Then
+            iTimeLimit = 0
+            sLimitations = sLimitations & IIf(Not sLimitations = "", vbNewLine, "") & " - Time Limit"
+        End If
+
+        Try
+            If LCase(Trim(oIniFile.GetString("quiz", "emailresults", ""))) = "yes" Then
+
+                If Not bUnregistered Then
+
+                    sEmailResultsTo = Trim(oIniFile.GetString("quiz", "emailto", ""))
+                    sEmailResultsFrom = Trim(oIniFile.GetString("quiz", "emailfrom", ""))
+
+                    ' The To address needs both "@" and ".". The From address is replaced only
+                    ' when it is empty or lacks both characters.
+                    If Len(sEmailResultsTo) > 0 And InStr(sEmailResultsTo, "@") > 0 And InStr(sEmailResultsTo, ".") > 0 Then
+
+                        '// Get the outgoing SMTP mail server name from the currently built 
+                        '// quiz, if there is no smtp server identified then do not allow the 
+                        '// results to be email-able.
+                        sSMTPServer = Trim(oIniFile.GetString("quiz", "smtpserver", ""))
+
+                        If Len(sSMTPServer) > 0 Then
+
+                            '// Insure there is a "from" email address identified, if not use the 
+                            '// To email address as the From address.
+                            If Len(sEmailResultsFrom) < 1 Or (InStr(sEmailResultsFrom, "@") < 1 And InStr(sEmailResultsFrom, ".") < 1) Then
+                                sEmailResultsFrom = sEmailResultsTo
+                            End If
+
+                            sSMTPUser = Trim(oIniFile.GetString("quiz", "smtpuser", ""))
+                            sSMTPPass = Trim(oIniFile.GetString("quiz", "smtppass", ""))
+
+                            bEmailResults = True
+
+                        End If
+
+                    End If
+
+                Else
+
+                    sLimitations = sLimitations & IIf(Not sLimitations = "", vbNewLine, "") & " - Sending Results"
+
+                End If
+
+            End If
+
+        Catch ex As Exception
+        End Try
+
+        ' With back disabled, the real button moves off-screen and out of the tab order, and the
+        ' placeholder takes its place and size.
+        If LCase(Trim(oIniFile.GetString("quiz", "back", "yes"))) = "no" Then
+
+            btnFakeBack.Left = btnBack.Left
+            btnFakeBack.Top = btnBack.Top
+            btnFakeBack.Width = btnBack.Width
+            btnFakeBack.Height = btnBack.Height
+            btnBack.Visible = False
+            btnBack.Left = -1000
+            btnBack.Top = -1000
+            btnBack.TabStop = False
+            btnFakeBack.Visible = True
+
+        End If
+
+        ' The minutes are multiplied by 60, so 30 gives 1800.
+        iTimeLimitMS = iTimeLimit * 60
+
+        '// Hold the values of Randomization until later so we can double confirm that the user
+        '// is a paying customer before displaying questions out of order.
+        Dim bIsRandomized As Boolean = False
+        Dim iMaxQuestionCount As Integer = -1
+
+        Try
+
+            If LCase(Trim(oIniFile.GetString("quiz", "randomized", "no"))) = "yes" Then
+
+                If Not bUnregistered Then
+                    bIsRandomized = True
+                Else
+                    sLimitations = sLimitations & IIf(Not sLimitations = "", vbNewLine, "") & " - Randomized Questions"
+                End If
+
+            End If
+
+        Catch ex As Exception
+        End Try
+
+        '// Check to see if the amount of question should be limited
+        Try
+
+            Dim sMaxQuestions As String = Trim(oIniFile.GetString("quiz", "maxquestions", "-1"))
+
+            If IsNumeric(sMaxQuestions) Then
+                If Val(sMaxQuestions) > 0 Then
+                    If Not bUnregistered Then
+                        iMaxQuestionCount = Val(sMaxQuestions)
+                    Else
+                        sLimitations = sLimitations & IIf(Not sLimitations = "", vbNewLine, "") & " - Question Amount"
+                    End If
+                End If
+            End If
+
+        Catch ex As Exception
+        End Try
+
+        '// Load the number of questions, answers, correct answers, and the descriptions of 
+        '// why they were correct into a variable.  Should be able to hold 3,000 questions
+        '// comfortably (cool).
+        ReDim iCORRECTTEMP(3001)
+        ReDim iCORRECT(3001)
+        ReDim sQUESTIONS(3001)
+        ReDim sCORRECTDESC(3001)
+        ReDim sANSWER1(3001)
+        ReDim sANSWER2(3001)
+        ReDim sANSWER3(3001)
+        ReDim sANSWER4(3001)
+        ReDim sANSWER5(3001)
+        ReDim sANSWER6(3001)
+        ReDim sIMAGE(3001)
+        ReDim sIMAGE2(3001)
+        ReDim sIMAGE3(3001)
+
+        bFoundAdditionalAnswers = False
+        bFoundAdditionalImages = False
+
+        ' Questions are read from index 1. The first blank question ends the list, so any after a
+        ' gap are ignored.
+        For qCounter = 1 To 3000
+
+            If bIsZipped Then
+
+                '// Stops loading when the question is blank
+                If Trim(arQuestions(qCounter)) = "" Then
+                    Exit For
+                End If
+
+                sQUESTIONS(qCounter) = arQuestions(qCounter)
+                sCORRECTDESC(qCounter) = arDescriptions(qCounter)
+                sANSWER1(qCounter) = arAnswer1(qCounter)
+                sANSWER2(qCounter) = arAnswer2(qCounter)
+                sANSWER3(qCounter) = arAnswer3(qCounter)
+                sIMAGE(qCounter) = arImages(qCounter)
+
+                If Not bUnregistered Then
+
+                    sANSWER4(qCounter) = arAnswer4(qCounter)
+                    sANSWER5(qCounter) = arAnswer5(qCounter)
+                    sANSWER6(qCounter) = arAnswer6(qCounter)
+                    sIMAGE2(qCounter) = arImages2(qCounter)
+                    sIMAGE3(qCounter) = arImages3(qCounter)
+
+                Else
+
+                    ' Trial packages blank the fourth to sixth answers and the extra images.
+                    ' Finding any of them adds a line to the limitations list.
+                    If arAnswer4(qCounter) <> "" Or arAnswer5(qCounter) <> "" Or arAnswer6(qCounter) <> "" Then
+                        bFoundAdditionalAnswers = True
+                    End If
+
+                    If arImages2(qCounter) <> "" Or arImages3(qCounter) <> "" Then
+                        bFoundAdditionalImages = True
+                    End If
+
+                    sANSWER4(qCounter) = ""
+                    sANSWER5(qCounter) = ""
+                    sANSWER6(qCounter) = ""
+                    sIMAGE2(qCounter) = ""
+                    sIMAGE3(qCounter) = ""
+
+                End If
+
+                iCORRECT(qCounter) = arCorrectAnswers(qCounter)
+
+            Else
+
+                '// Stops loading when the question is blank
+                If Trim(oIniFile.GetString("question" & qCounter, "question", "")) = "" Then
+                    Exit For
+                End If
+
+                sQUESTIONS(qCounter) = oIniFile.GetString("question" & qCounter, "question", "")
+                sANSWER1(qCounter) = oIniFile.GetString("question" & qCounter, "answer1", "")
+                sANSWER2(qCounter) = oIniFile.GetString("question" & qCounter, "answer2", "")
+                sANSWER3(qCounter) = oIniFile.GetString("question" & qCounter, "answer3", "")
+
+                If Not bUnregistered Then
+
+                    '// DOES NOT BELONG TO THE BASIC PACKAGE:
+                    '// - Add these three answer values and place them where
+                    '// it would be appropriate in the decoder and normal flow
+                    '// of the program.
+                    sANSWER4(qCounter) = oIniFile.GetString("question" & qCounter, "answer4", "")
+                    sANSWER5(qCounter) = oIniFile.GetString("question" & qCounter, "answer5", "")
+                    sANSWER6(qCounter) = oIniFile.GetString("question" & qCounter, "answer6", "")
+
+                    sIMAGE2(qCounter) = oIniFile.GetString("question" & qCounter, "image2", "")
+                    sIMAGE3(qCounter) = oIniFile.GetString("question" & qCounter, "image3", "")
+
+                Else
+
+                    If Not oIniFile.GetString("question" & qCounter, "answer4", "") = "" Or Not oIniFile.GetString("question" & qCounter, "answer5", "") = "" Or Not oIniFile.GetString("question" & qCounter, "answer6", "") = "" Then
+                        bFoundAdditionalAnswers = True
+                    End If
+
+                    If Not oIniFile.GetString("question" & qCounter, "image2", "") = "" Or Not oIniFile.GetString("question" & qCounter, "image3", "") = "" Then
+                        bFoundAdditionalImages = True
+                    End If
+
+                    sANSWER4(qCounter) = ""
+                    sANSWER5(qCounter) = ""
+                    sANSWER6(qCounter) = ""
+                    sIMAGE2(qCounter) = ""
+                    sIMAGE3(qCounter) = ""
+
+                End If
+
+                iCORRECT(qCounter) = oIniFile.GetString("question" & qCounter, "correct", "")
+                sCORRECTDESC(qCounter) = oIniFile.GetString("question" & qCounter, "correctdescription", "")
+                sIMAGE(qCounter) = oIniFile.GetString("question" & qCounter, "image", "")
+
+            End If
+
+            iTotalQuestions = iTotalQuestions + 1
+
+        Next qCounter
+
+        If bFoundAdditionalAnswers = True Then
+            sLimitations = sLimitations & IIf(Not sLimitations = "", vbNewLine, "") & " - More than Three Answers per Question"
+        End If
+
+        If bFoundAdditionalImages = True Then
+            sLimitations = sLimitations & IIf(Not sLimitations = "", vbNewLine, "") & " - More than One Image per Question"
+        End If
+
+        If iTotalQuestions >= 1 Then
+
+            ' The list holds the original question numbers 1..iTotalQuestions, shuffled only for
+            ' paying, randomized quizzes.
+            Dim arRandomString As New ArrayList
+
+            For iCounter = 1 To iTotalQuestions
+                arRandomString.Add(iCounter)
+            Next
+
+            If bIsRandomized = True Then
+                ShuffleInPlace(arRandomString)
+            End If
+
+            q = 1
+
+            For Each rsi As Integer In arRandomString
+
+                aQuestions(q) = sQUESTIONS(rsi)
+                aAnswer1(q) = sANSWER1(rsi)
+                aAnswer2(q) = sANSWER2(rsi)
+                aAnswer3(q) = sANSWER3(rsi)
+                aAnswer4(q) = sANSWER4(rsi)
+                aAnswer5(q) = sANSWER5(rsi)
+                aAnswer6(q) = sANSWER6(rsi)
+                aCorrectAnswers(q) = iCORRECT(rsi)
+                aDescriptions(q) = sCORRECTDESC(rsi)
+                aImages(q) = sIMAGE(rsi)
+                aImages2(q) = sIMAGE2(rsi)
+                aImages3(q) = sIMAGE3(rsi)
+                ' aOrderList maps each shown position back to its original question. A shuffle of
+                ' [3,1,2] gives aOrderList(1) = 3.
+                aOrderList(q) = rsi
+
+                ' The cap applies only to shuffled quizzes, and fixed-order quizzes keep every
+                ' question. With 50 questions and a cap of 10, copying stops after position 10 and
+                ' the total becomes 10.
+                If iMaxQuestionCount > 0 And bIsRandomized = True Then
+                    If q >= iMaxQuestionCount Then
+                        iTotalQuestions = iMaxQuestionCount
+                        Exit For
+                    End If
+                End If
+
+                q = q + 1
+
+            Next
+
+        End If
+
+        lblQuestionCount.Text = "Total Questions: " & CStr(iTotalQuestions)
+        lblQuestionCount.Left = Panel1.Width / 2 - lblQuestionCount.Width / 2
+
+        Try
+            ' This removes the decoded temporary copy. A failure here is ignored.
+            File.Delete(sTempFileName)
+        Catch exError As Exception
+        End Try
+
+        ShowStatus("", False, True, True, False)
+        Me.Text = "FenreRel - " & lblTitle2.Text
+        ' Randomization is published only after all checks have passed.
+        bRandomizedQuiz = bIsRandomized
+        bIsLoaded = True
+
+        Return True
+
+' This label is reached only by GoTo when loading stops after a prompt or the attempt check.
+results:
+
+        Return bResult
+
+End Function
+#End Region
+
+End Class
+
+'// Only lets the quiz data file bring back plain lists, tables and simple values.
+Friend NotInheritable Class QuizPackageBinder
+    Inherits System.Runtime.Serialization.SerializationBinder
+
+    ''' <summary>
+    ''' Names are full type names as the formatter reports them. Generic collections and arrays of
+    ''' other element types aren't listed, so they are rejected.
+    ''' </summary>
+    Private Shared ReadOnly sAllowedTypes() As String = {"System.Collections.Hashtable", "System.Collections.ArrayList", _
+                                                         "System.String", "System.Int16", "System.Int32", "System.Int64", _
+                                                         "System.Boolean", "System.Double", "System.Single", "System.Decimal", _
+                                                         "System.DateTime", "System.Byte", "System.Char", "System.DBNull", _
+                                                         "System.Object[]", "System.String[]"}
+
+    ''' <summary>
+    ''' The type name must match an entry exactly and the assembly must be mscorlib. Returning
+    ''' Nothing lets the formatter resolve the allowed type itself, while anything else throws and
+    ''' stops deserialization.
+    ''' </summary>
+    Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+        If Array.IndexOf(sAllowedTypes, typeName) < 0 OrElse Not assemblyName.StartsWith("mscorlib", StringComparison.OrdinalIgnoreCase) Then
+            Throw New System.Runtime.Serialization.SerializationException("Unexpected type in quiz package: " & typeName)
+        End If
+        Return Nothing
+    End Function
+
+End Class
