@@ -3,7 +3,8 @@ Imports System.Drawing
 Partial Public Class frmMain 'Re-open original class with just the methods added from this file.
     Inherits System.Windows.Forms.Form
 
-    Private Sub txtSMTP_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtSMTP_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles txtSMTP.TextChanged
         bIsChanged = True
         ToggleSaveStatus(bIsChanged)
         ' Clearing the server also unticks chkPW. Test is on only when both address and server are
@@ -19,7 +20,8 @@ Partial Public Class frmMain 'Re-open original class with just the methods added
         btnTest.Enabled = bEmailResults
     End Sub 'If they change the email settings
 
-    Private Sub txtEmail_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtEmail_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles txtEmail.TextChanged
         bIsChanged = True
         ToggleSaveStatus(bIsChanged)
         ' Clearing the address also unticks chkPW, the same as clearing the server.
@@ -34,7 +36,8 @@ Partial Public Class frmMain 'Re-open original class with just the methods added
         btnTest.Enabled = bEmailResults
     End Sub 'If they change the email settings
 
-    Private Sub txtPass_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtPass_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles txtPass.TextChanged
         bIsChanged = True
         ToggleSaveStatus(bIsChanged)
         If Len(txtEmail.Text) > 0 And Len(txtSMTP.Text) > 0 Then
@@ -45,7 +48,8 @@ Partial Public Class frmMain 'Re-open original class with just the methods added
         btnTest.Enabled = bEmailResults
     End Sub 'If they change the email settings
 
-    Private Sub cbEmail_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cbEmail_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles cbEmail.CheckedChanged
 
 
         If cbEmail.Checked Then
@@ -103,7 +107,8 @@ Partial Public Class frmMain 'Re-open original class with just the methods added
         End If
     End Sub 'If they select the email results option
 
-    Private Sub btnTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles btnTest.Click
         btnTest.Enabled = False 'Just to let them know it was pressed.
         ' Every stored setting and bEmailResults is cleared first, so any failed check leaves
         ' nothing from an earlier test.
@@ -312,61 +317,75 @@ Partial Public Class frmMain 'Re-open original class with just the methods added
         Return True
     End Function 'Sync menus with toolbar
 
-    Private Sub mnuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles mnuExit.Click
         Me.Close()
     End Sub 'Exit
 
-    Private Sub mnuNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles mnuNew.Click
         Call btnNew_Click(sender, e)
     End Sub 'New
 
-    Private Sub mnuOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles mnuOpen.Click
         Call btnOpen_Click(sender, e)
     End Sub 'Open
 
-    Private Sub mnuSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles mnuSave.Click
         ' bSaveNow is cleared so btnSave_Click sees it as False when run from the menu.
         bSaveNow = False
         Call btnSave_Click(sender, e)
     End Sub 'Save
 
-    Private Sub mnuNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles mnuNext.Click
         Call btnNext_Click(sender, e)
     End Sub 'Next Question
 
-    Private Sub mnuPrevious_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuPrevious_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles mnuPrevious.Click
         Call btnBack_Click(sender, e)
     End Sub 'Previous Question
 
-    Private Sub mnuFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles mnuFirst.Click
         Call btnFirst_Click(sender, e)
     End Sub 'First Question
 
-    Private Sub mnuLast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuLast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles mnuLast.Click
         Call btnLast_Click(sender, e)
     End Sub 'Last Question
 
-    Private Sub mnuClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles mnuClear.Click
         Call btnClear_Click(sender, e)
     End Sub 'Clear Current Question
 
-    Private Sub mnuRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles mnuRemove.Click
         Call btnDelete_Click(sender, e)
     End Sub 'Remove Current Question
 
-    Private Sub FileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles FileToolStripMenuItem.Click
         Dim bResult As Boolean = UpdateMenus()
     End Sub 'Update Menus
 
-    Private Sub ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles ToolStripMenuItem1.Click
         Dim bResult As Boolean = UpdateMenus()
     End Sub 'Update Menus
 
-    Private Sub ViewToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ViewToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles ViewToolStripMenuItem.Click
         Dim bResult As Boolean = UpdateMenus()
     End Sub 'Update Menus
 
-    Private Sub txtUser_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtUser_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles txtUser.TextChanged
         bIsChanged = True
         ToggleSaveStatus(bIsChanged)
         If Len(txtEmail.Text) > 0 And Len(txtSMTP.Text) > 0 Then
@@ -377,7 +396,8 @@ Partial Public Class frmMain 'Re-open original class with just the methods added
         btnTest.Enabled = bEmailResults
     End Sub 'If they change the email settings
 
-    Private Sub mnuRegister_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuRegister_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles mnuRegister.Click
         If bRegistered = True Then
             ' The shown name is the menu text with the first "&Registered to " removed. The
             ' default button is No.
@@ -458,7 +478,7 @@ Partial Public Class frmMain 'Re-open original class with just the methods added
                 If InStr(LCase(sFileName), ".tmp") = 0 Then
                     save1.InitialDirectory = Path.GetDirectoryName(sFileName)
                     open2.InitialDirectory = Path.GetDirectoryName(sFileName)
-                    SaveSetting("Jane Example\FenreRel", "Settings", "LastPathProjects", save1.InitialDirectory)
+                    SaveSetting("Jane Sample\FenreRel", "Settings", "LastPathProjects", save1.InitialDirectory)
                 End If
             Catch ex As Exception
             End Try
@@ -470,19 +490,23 @@ Partial Public Class frmMain 'Re-open original class with just the methods added
         End Try
     End Sub
 
-    Private Sub mnuMRU1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuMRU1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles mnuMRU1.Click
         Call OpenMRUFile(mnuMRU1.ToolTipText)
     End Sub 'MRU#1
 
-    Private Sub mnuMRU2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuMRU2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles mnuMRU2.Click
         Call OpenMRUFile(mnuMRU2.ToolTipText)
     End Sub 'MRU#2
 
-    Private Sub mnuMRU3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuMRU3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles mnuMRU3.Click
         Call OpenMRUFile(mnuMRU3.ToolTipText)
     End Sub 'MRU#3
 
-    Private Sub mnuMRU4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuMRU4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles mnuMRU4.Click
         Call OpenMRUFile(mnuMRU4.ToolTipText)
     End Sub 'MRU#4
 
@@ -490,7 +514,8 @@ Partial Public Class frmMain 'Re-open original class with just the methods added
 
     End Sub
 
-    Private Sub mnuHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles mnuHelp.Click
         Try
             Dim WebBrowser As New Process
             ' The name is added only when it is longer than 2 characters.
@@ -505,14 +530,16 @@ Partial Public Class frmMain 'Re-open original class with just the methods added
         End Try
     End Sub 'Launch Website
 
-    Private Sub mnuAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles mnuAbout.Click
         With frmAbout
             .Owner = Me
             .ShowDialog()
         End With
     End Sub 'About
 
-    Private Sub mnuUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles mnuUpdate.Click
         Dim sPostData As String = ""
         ' The version comes from the ProductVersion of the running assembly's file.
         sPostData &= "&v=" & System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).ProductVersion
@@ -529,5 +556,119 @@ Partial Public Class frmMain 'Re-open original class with just the methods added
             MsgBox("Unable to launch your browser to the updater page at http://www.quizbuilder.example/" & vbCrLf & vbCrLf & "Please visit http://www.quizbuilder.example/ manually to check for the latest version.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "Error")
         End Try
     End Sub 'Check for Updates
+
+    Private Sub btnBack_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBack.Click
+        ' The shown question is stored first when it has any content, with the same checks as
+        ' Next. Then the previous question is shown, or the first one after btnFirst_Click.
+        Dim liveUpdate As Boolean = bIsChanged
+        Dim bToFirst As Boolean = bQuestionJumpButton
+        bQuestionJumpButton = False
+        If iCurrentQuestion < 1 Then Exit Sub
+
+        If Trim(txtQuestion.Text & answer1.Text & answer2.Text & answer3.Text & answer4.Text & answer5.Text & answer6.Text & txtDescription.Text & txtImage.Text) <> "" Or correct1.Checked Or correct2.Checked Or correct3.Checked Or correct4.Checked Or correct5.Checked Or correct6.Checked Then
+            Dim iGood As Integer = CheckQuestion()
+            If iGood = 0 Then Exit Sub
+            Dim n As Integer = iCurrentQuestion + 1
+            aQuestions(n) = Trim(txtQuestion.Text)
+            aDescriptions(n) = Trim(txtDescription.Text)
+            aAnswer1(n) = Trim(answer1.Text)
+            aAnswer2(n) = Trim(answer2.Text)
+            aAnswer3(n) = Trim(answer3.Text)
+            aAnswer4(n) = Trim(answer4.Text)
+            aAnswer5(n) = Trim(answer5.Text)
+            aAnswer6(n) = Trim(answer6.Text)
+            aImages(n) = Trim(txtImage.Text)
+            aImages2(n) = Trim(txtImage2.Text)
+            aImages3(n) = Trim(txtImage3.Text)
+            aCorrectAnswers(n) = iGood
+        End If
+
+        For i As Integer = 0 To 3000
+            If Trim(aQuestions(i)) <> "" Then iTotalQuestions = i
+        Next
+
+        ' LoadQuestion takes the shown number in iCurrentQuestion, which then goes back to being
+        ' one below it, as Next keeps it.
+        If bToFirst Then iCurrentQuestion = 1
+        LoadQuestion(iCurrentQuestion)
+        iCurrentQuestion -= 1
+        btnBack.Enabled = (iCurrentQuestion > 0)
+        btnDelete.Enabled = Not (iCurrentQuestion = iTotalQuestions Or iTotalQuestions < 0)
+        If Not liveUpdate Then
+            bIsChanged = False
+            ToggleSaveStatus(bIsChanged)
+        End If
+        Dim bResult As Boolean = UpdateMenus()
+    End Sub 'Store current question and Go To Previous Question in Quiz
+
+    ' The checks Next makes before storing a question: returns the correct answer (1 to 6), or 0
+    ' after telling the user what is missing.
+    Private Function CheckQuestion() As Integer
+        Dim aCorrect() As RadioButton = {correct1, correct2, correct3, correct4, correct5, correct6}
+        Dim aAnswer() As TextBox = {answer1, answer2, answer3, answer4, answer5, answer6}
+        Dim iGood As Integer = 0
+        For i As Integer = 0 To 5
+            If aCorrect(i).Checked Then iGood = i + 1
+        Next
+        If Trim(txtQuestion.Text) = "" Then
+            MsgBox("You must enter a question first!", MsgBoxStyle.Exclamation, "Required field missing")
+        ElseIf Trim(answer1.Text) = "" Or Trim(answer2.Text) = "" Then
+            MsgBox("You must enter at least 2 answers first!", MsgBoxStyle.Exclamation, "Required field missing")
+        ElseIf iGood = 0 Then
+            MsgBox("You must select the correct answer first!", MsgBoxStyle.Exclamation, "Required option missing")
+        ElseIf (txtImage2.Text <> "" And txtImage.Text = "") Or (txtImage3.Text <> "" And (txtImage.Text = "" Or txtImage2.Text = "")) Then
+            MsgBox("Images must be in sequential order! i.e. If you select image 2 you must also select image 1, and if you select 3 you must also select 1 and 2!", MsgBoxStyle.Exclamation, "Invalid option")
+        ElseIf Trim(aAnswer(iGood - 1).Text) = "" Then
+            MsgBox("You must select a valid correct answer first!", MsgBoxStyle.Exclamation, "Invalid option")
+        Else
+            Return iGood
+        End If
+        Return 0
+    End Function
+
+    ' Add Image
+    Public Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Try
+            If open1.InitialDirectory = "" Then open1.InitialDirectory = Environment.GetFolderPath(System.Environment.SpecialFolder.MyPictures).ToString
+        Catch ex As Exception
+        End Try
+        open1.Filter = "Images (*.gif;*.jpg;*.jpeg;*.png;*.ico;*.bmp;*.dib)|*.gif;*.jpg;*.jpeg;*.png;*.ico;*.bmp;*.dib|All Files (*.*)|*.*"
+        If open1.FileName = "OpenFileDialog1" Then open1.FileName = ""
+        If open1.ShowDialog = Windows.Forms.DialogResult.OK Then
+            Call LoadImageClone(open1.FileName, frmImage.picImage)
+            Try
+                open1.InitialDirectory = Path.GetDirectoryName(open1.FileName)
+                Call SaveSetting("Jane Sample\FenreRel", "Settings", "LastPathImages", open1.InitialDirectory)
+            Catch ex As Exception
+            End Try
+            txtImage.Text = open1.FileName
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Docks the image windows beside the main window again; they call this after zooming out.
+    ''' </summary>
+    Public Sub frmMain_LocationChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.LocationChanged
+        If Not Me.IsHandleCreated Then Exit Sub
+        Try
+            frmImage.frmImage_Move(sender, e)
+            frmImage2.frmImage2_Move(sender, e)
+            frmImage3.frmImage3_Move(sender, e)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub mnuSaveNow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSaveNow.Click
+        SaveQuiz(True)
+    End Sub 'Save to the open file without asking
+
+    Private Sub mnuToggleImages_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToggleImages.Click
+        Dim bHide As Boolean = (mnuToggleImages.Text = "Hide Images")
+        frmImage.Visible = Not bHide
+        frmImage2.Visible = Not bHide
+        frmImage3.Visible = Not bHide
+        mnuToggleImages.Text = IIf(bHide, "Show Images", "Hide Images")
+        SaveSetting("Jane Sample\FenreRel", "Settings", "HideImages", bHide.ToString)
+    End Sub 'Show/Hide Images
 
 End Class

@@ -10,10 +10,11 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
     Private bAlphaList As Boolean
-    Private aPleaseRegisterPrompts As ArrayList
+    Private aPleaseRegisterPrompts As New ArrayList
     Private bResetting As Boolean
 
-    Private Sub chkAlphaList_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkAlphaList_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles chkAlphaList.CheckedChanged
 
         chkAlphaList.Enabled = False
         If chkAlphaList.Checked = True Then
@@ -52,7 +53,8 @@ Partial Public Class frmMain
         chkAlphaList.Enabled = True
     End Sub
 
-    Private Sub txtQuizDescription_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtQuizDescription_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles txtQuizDescription.TextChanged
 
         bIsChanged = True
         ToggleSaveStatus(bIsChanged)
@@ -315,7 +317,7 @@ Partial Public Class frmMain
                 open3.InitialDirectory = Path.GetDirectoryName(save2.FileName)
                 ' The chosen folder is stored as the shared import/export path, so the next open
                 ' or save dialog starts there.
-                SaveSetting("Quiz Author\FenreRel", "Settings", "LastPathImportExport", open3.InitialDirectory)
+                SaveSetting("Jane Sample\FenreRel", "Settings", "LastPathImportExport", open3.InitialDirectory)
             Catch ex As Exception
 
             End Try

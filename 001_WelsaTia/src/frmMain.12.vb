@@ -49,7 +49,7 @@ Partial Public Class frmMain
                 Try
                     save2.InitialDirectory = Path.GetDirectoryName(open3.FileName)
                     ' Stores the chosen folder so later import and export dialogs start there.
-                    SaveSetting("Altalix QuadeLor\FenreRel", "Settings", "LastPathImportExport", save2.InitialDirectory)
+                    SaveSetting("Jane Sample\FenreRel", "Settings", "LastPathImportExport", save2.InitialDirectory)
                 Catch excptn As Exception
 
                 End Try

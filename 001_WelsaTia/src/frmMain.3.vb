@@ -7,21 +7,37 @@ Imports ICSharpCode.SharpZipLib.Zip
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Private aCorrectAnswers() As Integer
-    Private aQuestions() As String
-    Private aDescriptions() As String
-    Private aAnswer1() As String
-    Private aAnswer2() As String
-    Private aAnswer3() As String
-    Private aAnswer4() As String
-    Private aAnswer5() As String
-    Private aAnswer6() As String
-    Public aImages() As String
-    Public aImages2() As String
-    Public aImages3() As String
+    Private aCorrectAnswers(3001) As Integer
+    Private aQuestions(3001) As String
+    Private aDescriptions(3001) As String
+    Private aAnswer1(3001) As String
+    Private aAnswer2(3001) As String
+    Private aAnswer3(3001) As String
+    Private aAnswer4(3001) As String
+    Private aAnswer5(3001) As String
+    Private aAnswer6(3001) As String
+    Public aImages(3001) As String
+    Public aImages2(3001) As String
+    Public aImages3(3001) As String
     Private iTotalQuestions As Integer
     Private bIsSaving As Boolean
     Private bCSCEQ As Boolean
+
+    Dim iCorrectAnswer As Integer = -1
+    Dim iTimeLimit As Integer = 0
+    Dim iTimeLimitMS As Integer = 0
+    Dim iPassMark As Integer = 0
+
+    Dim sTempFileName As String = ""
+    Dim sTemporaryPath As String = ""
+
+    Dim sEmailResultsTo As String = ""
+    Dim sEmailResultsFrom As String = ""
+    Dim bEmailResults As Boolean = False
+
+    Dim sSMTPServer As String = ""
+    Dim sSMTPUser As String = ""
+    Dim sSMTPPass As String = ""
 
     Friend WithEvents txtSMTP As System.Windows.Forms.TextBox
     Friend WithEvents cbEmail As System.Windows.Forms.CheckBox
@@ -34,12 +50,12 @@ Partial Public Class frmMain
     Friend WithEvents chkUpload As System.Windows.Forms.CheckBox
     Friend WithEvents txtQuizDescription As System.Windows.Forms.TextBox
 
-    Dim sPackageCurrentVersion
+    Dim sPackageCurrentVersion As Object = "1.0.3" 'increment this when the package structure changes
 
     Private sGUID As String
     Private bShownStatus As Boolean
 
-    Dim aZPW As ArrayList
+    Dim aZPW As New ArrayList
     Public Function GenerateTest(ByVal sFileName As String, Optional ByVal bNonUnicodeEncode As Boolean = False) As Boolean
         Dim i
         Dim sMissingOptions As String

@@ -102,11 +102,13 @@ Partial Public Class frmMain
     ''' <summary>
     ''' End stops the whole process at once, including the separate image forms.
     ''' </summary>
-    Private Sub frmMain_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub frmMain_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) _
+        Handles Me.FormClosed
         End
     End Sub
 
-    Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) _
+        Handles Me.FormClosing
         If bIsChanged = True Then
             ' The result stays Cancel unless a prompt answers. When bCSCEQ is True, the prompt is
             ' skipped and the answer is treated as No.

@@ -12,7 +12,8 @@ Partial Public Class frmMain
     Friend WithEvents mnuRegister As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
 
-    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles MyBase.Load
 
         Call CheckICSharpCode(False)
         Call LoadZPW()

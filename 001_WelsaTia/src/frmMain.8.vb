@@ -243,7 +243,7 @@ Partial Public Class frmMain
                         If InStr(LCase(save1.FileName), ".tmp") = 0 Then
 
                             open2.InitialDirectory = Path.GetDirectoryName(save1.FileName)
-                            SaveSetting("Sample Author\FenreRel", "Settings", "LastPathProjects", open2.InitialDirectory)
+                            SaveSetting("Jane Sample\FenreRel", "Settings", "LastPathProjects", open2.InitialDirectory)
 
                         End If
                     Catch ex As Exception

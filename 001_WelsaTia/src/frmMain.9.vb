@@ -95,7 +95,7 @@ Partial Public Class frmMain
                         save1.InitialDirectory = IO.Path.GetDirectoryName(open2.FileName)
                         ' SaveSetting stores the folder in the per-user VB program settings, so it
                         ' survives restarts.
-                        Call SaveSetting("Altalix QuadeLor\FenreRel", "Settings", "LastPathProjects", save1.InitialDirectory)
+                        Call SaveSetting("Jane Sample\FenreRel", "Settings", "LastPathProjects", save1.InitialDirectory)
                     End If
                 Catch ex As Exception
 
@@ -222,7 +222,7 @@ Partial Public Class frmMain
                     ' Remembers the folder for the next pick and stores it in the user's settings.
                     open1.InitialDirectory = IO.Path.GetDirectoryName(open1.FileName)
                     strPath = open1.InitialDirectory
-                    Call SaveSetting("Altalix QuadeLor\FenreRel", "Settings", "LastPathImages", strPath)
+                    Call SaveSetting("Jane Sample\FenreRel", "Settings", "LastPathImages", strPath)
                 Catch ex As Exception
 
                 End Try
@@ -254,7 +254,7 @@ Partial Public Class frmMain
                     Dim strPath As String
                     open1.InitialDirectory = IO.Path.GetDirectoryName(open1.FileName)
                     strPath = open1.InitialDirectory
-                    Call SaveSetting("Altalix QuadeLor\FenreRel", "Settings", "LastPathImages", strPath)
+                    Call SaveSetting("Jane Sample\FenreRel", "Settings", "LastPathImages", strPath)
                 Catch ex As Exception
 
                 End Try
@@ -434,7 +434,8 @@ Partial Public Class frmMain
         If Len(txtPW.Text) = 0 Then chkPW.Checked = False
     End Sub
 
-    Private Sub txtPWUse_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtPWUse_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles txtPWUse.TextChanged
         bIsChanged = True
         Call ToggleSaveStatus(bIsChanged)
         If Len(txtPWUse.Text) = 0 Then chkPWUse.Checked = False
@@ -454,7 +455,8 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub chkPWUse_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkPWUse_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+        Handles chkPWUse.CheckedChanged
         If chkPWUse.Checked = True Then
             If bRegistered = False And bLoadingQuestions = False Then PleaseRegister(vbTab & "- Package Password Protection for Usage", True, "chkPWUse")
             txtPWUse.Enabled = True

@@ -447,7 +447,7 @@ Partial Public Class frmMain
                         Next
 
                         ShowStatus("Uploading Results", True, True, True, True)
-                        Dim touri As Object = "https://www.quizresults.example/frontend/results/postresults.php"
+                        Dim touri As Object = GetSetting("Jordan Sample\FenreRel", "Settings", "ResultsUploadURL", "https://www.quizresults.example/frontend/results/postresults.php")
                         Try
                             Dim wc As WebClient = New WebClient()
                             Dim bres() As Byte = wc.UploadFile(touri, "POST", sTempFileResultsXML)

@@ -53,7 +53,7 @@ Partial Public Class frmMain
 
             Dim zf As ICSharpCode.SharpZipLib.Zip.ZipFile = New ICSharpCode.SharpZipLib.Zip.ZipFile(sFileName)
             Try
-                zf.Password = Encoder("2f732f263e3d6f4b3bdeff89419d3ddc7efc8aaab0b8f1f0b61be829f3a7700b728335cdcc238fb1271d1e94", True, 0, True, True, False)
+                zf.Password = Encoder(Encoder("2ZPW_PART_032ZPW_PART_0622ZPW_PART_082ZPW_PART_102ZPW_PART_112ZPW_PART_1222ZPW_PART_142ZPW_PART_172ZPW_PART_182ZPW_PART_1922ZPW_PART_242ZPW_PART_27", False, 0, True, True, False), True, 0, True, True, False)
                 Dim sExtractRoot As String = Path.GetFullPath(CStr(sTempLocation))
                 For Each zEntry As ICSharpCode.SharpZipLib.Zip.ZipEntry In zf
                     ' Each entry name is resolved to a full path first. A name such as "..\..\x"
@@ -457,7 +457,7 @@ Partial Public Class frmMain
                             ' Each stored value under this GUID's Results key counts as one
                             ' earlier attempt. When the key doesn't exist, OpenSubKey returns
                             ' Nothing, the exception is swallowed below and loading continues.
-                            oRegistry = Registry.CurrentUser.OpenSubKey("SOFTWARE\VB and VBA Program Settings\Alex Sample\FenreRel\Results\" & sGUID, False)
+                            oRegistry = Registry.CurrentUser.OpenSubKey("SOFTWARE\VB and VBA Program Settings\Jordan Sample\FenreRel\Results\" & sGUID, False)
 
                             If oRegistry.ValueCount >= Val(sAttemptLimit) Then
 

@@ -370,7 +370,7 @@ Partial Public Class frmMain
         ' The last folder is stored only when one was recorded and the flag is set. SaveSetting
         ' writes under the current user's VB program settings in the registry.
         If sSaveSCEQPath <> "" And bSavedSCEQPath = True Then
-            SaveSetting("Sample Author\FenreRel", "Settings", "LastPathClientSCEQ", sSaveSCEQPath)
+            SaveSetting("Jordan Example\FenreRel", "Settings", "LastPathClientSCEQ", sSaveSCEQPath)
         End If
 
     End Sub

@@ -564,4 +564,140 @@ Partial Public Class frmMain
         ' The start time is recorded after setup, as long date and long time text.
         sBeginTime = Now.ToLongDateString & " " & Now.ToLongTimeString
     End Sub
+
+    Private Sub tmrTimeLimit_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrTimeLimit.Tick
+        ' Counts down one second a tick, shown as btnBegin_Click shows it. At zero the choice on
+        ' screen is kept, as Next keeps it, and the quiz ends.
+        iTimeLimitMS -= 1
+        Dim test As Object = Format(Int(iTimeLimitMS / 60), "0#") & "m " & Format(iTimeLimitMS Mod 60, "0#") & "s"
+        ToolStripStatusLabel1.Text = " Time Remaining: " & test
+        Me.Text = "FenreRel - " & test & " Remaining - " & lblTitle2.Text
+        If iTimeLimitMS <= 0 Then
+            tmrTimeLimit.Enabled = False
+            Dim aChoices() As RadioButton = {answer1, answer2, answer3, answer4, answer5, answer6}
+            For i As Integer = 0 To 5
+                If aChoices(i).Checked = True Then aAnswers(iCurrentQuestion) = i + 1
+            Next
+            GetResults(True)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Docks the image windows beside this window again; they call this after zooming out.
+    ''' </summary>
+    Public Sub frmMain_LocationChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Move
+        If Not Me.IsHandleCreated Then Exit Sub
+        Try
+            frmImage.frmImage_Move(sender, e)
+            frmImage2.frmImage2_Move(sender, e)
+            frmImage3.frmImage3_Move(sender, e)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click, btnExit2.Click, btnExit3.Click
+        Me.Close()
+    End Sub
+
+    Private Sub btnAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAbout.Click, btnAbout2.Click
+        frmAbout.ShowDialog(Me)
+    End Sub
+
+    Private Sub btnSaveResults_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveResults.Click
+        ' The second filter saves the text report; the others save the HTML page when there is one.
+        If Save1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            Try
+                File.WriteAllText(Save1.FileName, IIf(Save1.FilterIndex = 2 Or sResultsHTML = "", sResults, sResultsHTML))
+            Catch ex As Exception
+                MsgBox("Unable to save your results!" & vbNewLine & vbNewLine & ex.Message, MsgBoxStyle.Exclamation, "FenreRel - Save Failed")
+            End Try
+        End If
+    End Sub
+
+    Private Sub btnCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCopy.Click
+        Clipboard.SetText(sResults)
+    End Sub
+
+    Private iPrintLine As Integer = 0
+
+    Private Sub btnPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrint.Click
+        Dim dlgPrint As New PrintDialog
+        dlgPrint.Document = PrintDocument1
+        If dlgPrint.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            Try
+                iPrintLine = 0
+                PrintDocument1.Print()
+            Catch ex As Exception
+                MsgBox("Unable to print your results!" & vbNewLine & vbNewLine & ex.Message, MsgBoxStyle.Exclamation, "FenreRel - Print Failed")
+            End Try
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Lays the results text out line by line within the margins, going on where the last page
+    ''' stopped; long lines wrap inside the margins.
+    ''' </summary>
+    Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
+        Dim aLines() As String = Split(Replace(sResults, vbCr, ""), vbLf)
+        Dim y As Single = e.MarginBounds.Top
+        Using oFont As New Font("Courier New", 10)
+            Do While iPrintLine < aLines.Length
+                Dim fHeight As Single = e.Graphics.MeasureString(aLines(iPrintLine) & " ", oFont, e.MarginBounds.Width).Height
+                If y + fHeight > e.MarginBounds.Bottom And y > e.MarginBounds.Top Then Exit Do
+                e.Graphics.DrawString(aLines(iPrintLine), oFont, Brushes.Black, New RectangleF(e.MarginBounds.Left, y, e.MarginBounds.Width, fHeight))
+                y += fHeight
+                iPrintLine += 1
+            Loop
+        End Using
+        e.HasMorePages = (iPrintLine < aLines.Length)
+        If Not e.HasMorePages Then iPrintLine = 0
+    End Sub
+
+    Private Sub lblTimeLimit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblTimeLimit.Click
+        ' Only the "Click Here..." prompts ask again for a quiz package.
+        If lblTimeLimit.Text = "Click Here to Select a Quiz Package..." Or lblTimeLimit.Text = "Click Here to Select Another Quiz Package..." Then
+            frmMain_Load(sender, e)
+        End If
+    End Sub
+
+    ' Each box shows its text with doubled quotes made single.
+    Private Sub UndoubleQuotes(ByVal txtBox As TextBox)
+        If InStr(txtBox.Text, """""") > 0 Then txtBox.Text = Replace(txtBox.Text, """""", """")
+    End Sub
+
+    Private Sub txtAnswer1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAnswer1.TextChanged
+        UndoubleQuotes(txtAnswer1)
+    End Sub
+
+    Private Sub txtAnswer2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAnswer2.TextChanged
+        UndoubleQuotes(txtAnswer2)
+    End Sub
+
+    Private Sub txtAnswer3_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAnswer3.TextChanged
+        UndoubleQuotes(txtAnswer3)
+    End Sub
+
+    Private Sub txtAnswer4_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAnswer4.TextChanged
+        UndoubleQuotes(txtAnswer4)
+    End Sub
+
+    Private Sub txtAnswer5_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAnswer5.TextChanged
+        UndoubleQuotes(txtAnswer5)
+    End Sub
+
+    Private Sub txtAnswer6_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAnswer6.TextChanged
+        UndoubleQuotes(txtAnswer6)
+    End Sub
+
+    Private Sub lblQuestion_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblQuestion.TextChanged
+        UndoubleQuotes(lblQuestion)
+    End Sub
+
+    ' Clicking an answer's text chooses that answer.
+    Private Sub txtAnswer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAnswer1.Click, txtAnswer2.Click, txtAnswer3.Click, txtAnswer4.Click, txtAnswer5.Click, txtAnswer6.Click
+        Dim aTexts() As TextBox = {txtAnswer1, txtAnswer2, txtAnswer3, txtAnswer4, txtAnswer5, txtAnswer6}
+        Dim aChoices() As RadioButton = {answer1, answer2, answer3, answer4, answer5, answer6}
+        Dim i As Integer = Array.IndexOf(aTexts, sender)
+        If aChoices(i).Enabled Then aChoices(i).Checked = True
+    End Sub
 End Class
