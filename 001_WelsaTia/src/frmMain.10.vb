@@ -671,4 +671,57 @@ Partial Public Class frmMain 'Re-open original class with just the methods added
         SaveSetting("Jane Sample\FenreRel", "Settings", "HideImages", bHide.ToString)
     End Sub 'Show/Hide Images
 
+    ''' <summary>
+    ''' Writes the saved quiz and the player into one self-contained executable quiz, which unpacks
+    ''' into a temporary ckz_ folder and runs the player on the quiz with -/sceq/-. In /csceq mode
+    ''' nothing is asked: the .exe goes beside the package, with its name.
+    ''' </summary>
+    Private Sub mnuBuildEXE_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBuildEXE.Click
+        If bIsChanged = True Or sLastOpenedFile = "" Then
+            If SaveQuiz(IIf(sLastOpenedFile <> "", True, False)) = False Then Exit Sub
+        End If
+        If CheckChilkat() = False Then
+            MsgBox("Unable to load ""ChilkatDotNet.dll""!" & vbCrLf & vbCrLf & "This is required to create Self-Contained Executable Quiz files." & vbCrLf & vbCrLf & "Please reinstall FenreRel to resolve this issue.", MsgBoxStyle.Critical)
+            Exit Sub
+        End If
+
+        Dim sExeFile As String = Path.ChangeExtension(sLastOpenedFile, ".exe")
+        If bCSCEQ = False Then
+            save3.Filter = "Self-Contained Executable Quiz (*.exe)|*.exe|All Files (*.*)|*.*"
+            save3.FileName = Path.GetFileName(sExeFile)
+            If save3.InitialDirectory = "" Then save3.InitialDirectory = Path.GetDirectoryName(sLastOpenedFile)
+            If save3.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
+            sExeFile = save3.FileName
+            Try
+                save3.InitialDirectory = Path.GetDirectoryName(sExeFile)
+                SaveSetting("Jane Sample\FenreRel", "Settings", "LastPathBuild", save3.InitialDirectory)
+            Catch ex As Exception
+            End Try
+        End If
+
+        ShowStatus("Building Self-Contained Executable Quiz")
+        Dim sPlayerPath As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim zipChilkat As New Chilkat.Zip
+        Dim bBuilt As Boolean = False
+        Try
+            zipChilkat.UnlockComponent(sChilkatUnlock)
+            zipChilkat.NewZip(sExeFile)
+            zipChilkat.AutoRun = "FenreRel1.exe"
+            zipChilkat.AutoRunParams = """" & Path.GetFileName(sLastOpenedFile) & """ -/sceq/-"
+            bBuilt = zipChilkat.AppendOneFileOrDir(Path.Combine(sPlayerPath, "FenreRel1.exe"), False) _
+                AndAlso zipChilkat.AppendOneFileOrDir(Path.Combine(sPlayerPath, "ICSharpCode.SharpZipLib.dll"), False) _
+                AndAlso zipChilkat.AppendOneFileOrDir(sLastOpenedFile, False) _
+                AndAlso zipChilkat.WriteExe(sExeFile)
+        Catch ex As Exception
+            zipChilkat.LastErrorText = ex.Message
+        End Try
+        ShowStatus("", False)
+        If bBuilt Then
+            If bCSCEQ = False Then MsgBox("""" & sExeFile & """" & vbCrLf & vbCrLf & "The Self-Contained Executable Quiz has been built!", MsgBoxStyle.Information, "Executable Quiz Built")
+        Else
+            MsgBox("""" & sExeFile & """" & vbCrLf & vbCrLf & "Unable to build the Self-Contained Executable Quiz!" & vbCrLf & vbCrLf & "Details: " & zipChilkat.LastErrorText, MsgBoxStyle.Exclamation, "Error Building Executable Quiz")
+        End If
+        zipChilkat.Dispose()
+    End Sub 'Build EXE
+
 End Class

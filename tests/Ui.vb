@@ -1,0 +1,90 @@
+Imports System.Threading
+Imports System.Runtime.ExceptionServices
+
+''' <summary>
+''' Runs each test body on one thread that owns every form, as the programs run on theirs, and
+''' answers the modal boxes the body opens, as a user would. Each takes the next answer the test
+''' queued: a MsgBoxResult for a message box, a String typed into an input or file box and accepted
+''' (Nothing cancels), or an Action that works the dialog itself. With no answer queued a message
+''' box gets its default button and any other dialog is cancelled. Message texts go to Shown.
+''' </summary>
+Public Module Ui
+    Public ReadOnly Answers As New Queue(Of Object)
+    Public ReadOnly Shown As New List(Of String)
+    Private oHost As Control
+    Private ReadOnly oAnswered As New HashSet(Of Form)
+
+    Public Sub Run(ByVal body As Action)
+        If oHost Is Nothing Then
+            Dim oReady As New ManualResetEvent(False)
+            Dim oThread As New Thread(Sub()
+                                          oHost = New Control()
+                                          oHost.CreateControl()
+                                          Dim oTimer As New System.Windows.Forms.Timer With {.Interval = 100}
+                                          AddHandler oTimer.Tick, AddressOf AnswerDialogs
+                                          oTimer.Start()
+                                          oReady.Set()
+                                          Application.Run()
+                                      End Sub)
+            oThread.SetApartmentState(ApartmentState.STA)
+            oThread.IsBackground = True
+            oThread.Start()
+            oReady.WaitOne()
+        End If
+        Dim oError As Exception = Nothing
+        oHost.Invoke(New MethodInvoker(Sub()
+                                           Answers.Clear()
+                                           Shown.Clear()
+                                           Try
+                                               body()
+                                           Catch ex As Exception
+                                               oError = ex
+                                           End Try
+                                       End Sub))
+        If oError IsNot Nothing Then ExceptionDispatchInfo.Capture(oError).Throw()
+    End Sub
+
+    ''' <summary>Lets the forms handle what is waiting, for about iMilliseconds.</summary>
+    Public Sub Pump(Optional ByVal iMilliseconds As Integer = 300)
+        Dim dEnd As Date = Now.AddMilliseconds(iMilliseconds)
+        Do
+            Application.DoEvents()
+            Thread.Sleep(20)
+        Loop While Now < dEnd
+    End Sub
+
+    Private Sub AnswerDialogs(ByVal sender As Object, ByVal e As EventArgs)
+        For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If Not oForm.Modal OrElse Not oForm.Visible OrElse oAnswered.Contains(oForm) Then Continue For
+            oAnswered.Add(oForm)
+            Dim oAnswer As Object = If(Answers.Count > 0, Answers.Dequeue(), Nothing)
+            Dim oText As Reflection.FieldInfo = oForm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            If oText IsNot Nothing Then
+                Shown.Add(CStr(oText.GetValue(oForm)))
+                If TypeOf oAnswer Is MsgBoxResult Then
+                    oForm.DialogResult = CType(oAnswer, DialogResult)
+                Else
+                    CType(oForm.AcceptButton, Button).PerformClick()
+                End If
+            ElseIf TypeOf oAnswer Is Action(Of Form) Then
+                CType(oAnswer, Action(Of Form))(oForm)
+            ElseIf TypeOf oAnswer Is String Then
+                Dim oBox As Control = Find(oForm, Function(c) TypeOf c Is TextBox OrElse TypeOf c Is ComboBox)
+                oBox.Text = CStr(oAnswer)
+                CType(Find(oForm, Function(c) TypeOf c Is Button AndAlso (CType(c, Button).DialogResult = DialogResult.OK OrElse c.Text.Replace("&", "") = "Open" OrElse c.Text.Replace("&", "") = "Save")), Button).PerformClick()
+            Else
+                oForm.DialogResult = DialogResult.Cancel
+            End If
+        Next
+        oAnswered.RemoveWhere(Function(f) Not f.Visible)
+    End Sub
+
+    Public Function Find(ByVal oParent As Control, ByVal fMatch As Func(Of Control, Boolean)) As Control
+        For Each oChild As Control In oParent.Controls
+            If fMatch(oChild) Then Return oChild
+            Dim oFound As Control = Find(oChild, fMatch)
+            If oFound IsNot Nothing Then Return oFound
+        Next
+        Return Nothing
+    End Function
+End Module
