@@ -83,24 +83,20 @@ Public Module Programs
     End Sub
 
     ''' <summary>
-    ''' A small SMTP server on this machine that takes one message and keeps its text.
+    ''' A small SMTP server on this machine (the programs send to port 25) that takes one message and
+    ''' keeps its text.
     ''' </summary>
     Public Class SmtpSink
-        Private ReadOnly oListener As New TcpListener(IPAddress.Loopback, 0)
+        Private ReadOnly oListener As TcpListener
         Public Message As String = ""
         Private ReadOnly oThread As Threading.Thread
 
-        Public Sub New()
+        Public Sub New(ByVal iPort As Integer)
+            oListener = New TcpListener(IPAddress.Loopback, iPort)
             oListener.Start()
             oThread = New Threading.Thread(AddressOf Serve) With {.IsBackground = True}
             oThread.Start()
         End Sub
-
-        Public ReadOnly Property Port As Integer
-            Get
-                Return CType(oListener.LocalEndpoint, IPEndPoint).Port
-            End Get
-        End Property
 
         Public Function WaitForMessage() As String
             oThread.Join(10000)

@@ -13,6 +13,7 @@ Public Module Ui
     Public ReadOnly Shown As New List(Of String)
     Private oHost As Control
     Private ReadOnly oAnswered As New HashSet(Of Form)
+    Private ReadOnly oSeen As New Dictionary(Of Form, Integer)
 
     Public Sub Run(ByVal body As Action)
         If oHost Is Nothing Then
@@ -56,20 +57,32 @@ Public Module Ui
     Private Sub AnswerDialogs(ByVal sender As Object, ByVal e As EventArgs)
         For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList()
             If Not oForm.Modal OrElse Not oForm.Visible OrElse oAnswered.Contains(oForm) Then Continue For
+            Dim oText As Reflection.FieldInfo = oForm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            ' Other dialogs are answered once they are up: shown, or seen for two seconds.
+            If oText Is Nothing Then
+                If Not oSeen.ContainsKey(oForm) Then
+                    oSeen(oForm) = 0
+                    AddHandler oForm.Shown, Sub() oSeen(oForm) = 100
+                End If
+                oSeen(oForm) += 1
+                If oSeen(oForm) < 20 Then Continue For
+            End If
             oAnswered.Add(oForm)
             Dim oAnswer As Object = If(Answers.Count > 0, Answers.Dequeue(), Nothing)
-            Dim oText As Reflection.FieldInfo = oForm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             If oText IsNot Nothing Then
                 Shown.Add(CStr(oText.GetValue(oForm)))
                 If TypeOf oAnswer Is MsgBoxResult Then
                     oForm.DialogResult = CType(oAnswer, DialogResult)
                 Else
-                    CType(oForm.AcceptButton, Button).PerformClick()
+                    Dim aButtons() As Button = CType(oForm.GetType().GetField("buttons", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oForm), Button()).Where(Function(b) b IsNot Nothing).ToArray()
+                    Dim iDefault As Integer = CInt(oForm.GetType().GetField("msgbox_default", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oForm)) \ 256
+                    aButtons(Math.Min(iDefault, aButtons.Length - 1)).PerformClick()
                 End If
             ElseIf TypeOf oAnswer Is Action(Of Form) Then
-                CType(oAnswer, Action(Of Form))(oForm)
+                ' Posted, so that the boxes the action opens are answered too.
+                oHost.BeginInvoke(oAnswer, oForm)
             ElseIf TypeOf oAnswer Is String Then
-                Dim oBox As Control = Find(oForm, Function(c) TypeOf c Is TextBox OrElse TypeOf c Is ComboBox)
+                Dim oBox As Control = Find(oForm, Function(c) TypeOf c Is TextBox OrElse (c.GetType() Is GetType(ComboBox) AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown))
                 oBox.Text = CStr(oAnswer)
                 CType(Find(oForm, Function(c) TypeOf c Is Button AndAlso (CType(c, Button).DialogResult = DialogResult.OK OrElse c.Text.Replace("&", "") = "Open" OrElse c.Text.Replace("&", "") = "Save")), Button).PerformClick()
             Else
@@ -77,6 +90,9 @@ Public Module Ui
             End If
         Next
         oAnswered.RemoveWhere(Function(f) Not f.Visible)
+        For Each oForm As Form In oSeen.Keys.Where(Function(f) Not f.Visible).ToList()
+            oSeen.Remove(oForm)
+        Next
     End Sub
 
     Public Function Find(ByVal oParent As Control, ByVal fMatch As Func(Of Control, Boolean)) As Control

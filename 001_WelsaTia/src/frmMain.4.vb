@@ -663,7 +663,7 @@ Partial Public Class frmMain
             bIsChanged = False
 
             If bGenerateNewGUID Then
-                MsgBox("""" & sFileNameToUse & """" & vbCrLf & vbCrLf & "A new Quiz ID has been generated for the selected quiz package!" & vbCrLf & vbCrLf & vbTab & "Old Quiz ID: " & IIf(sOriginalGUID.Length > 32, sOriginalGUID.Substring(0, 32), sOriginalGUID) & vbCrLf & vbTab & "New Quiz ID: " & IIf(sGUID.Length > 32, sGUID.Substring(0, 32), sGUID) & vbCrLf & vbCrLf & "If this was a mistake simply start a new quiz package or open another quiz package without saving this one.", MsgBoxStyle.Information)
+                MsgBox("""" & sFileNameToUse & """" & vbCrLf & vbCrLf & "A new Quiz ID has been generated for the selected quiz package!" & vbCrLf & vbCrLf & vbTab & "Old Quiz ID: " & If(sOriginalGUID.Length > 32, sOriginalGUID.Substring(0, 32), sOriginalGUID) & vbCrLf & vbTab & "New Quiz ID: " & If(sGUID.Length > 32, sGUID.Substring(0, 32), sGUID) & vbCrLf & vbCrLf & "If this was a mistake simply start a new quiz package or open another quiz package without saving this one.", MsgBoxStyle.Information)
                 bIsChanged = True
             End If
 
