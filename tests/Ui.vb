@@ -12,8 +12,8 @@ Public Module Ui
     Public ReadOnly Answers As New Queue(Of Object)
     Public ReadOnly Shown As New List(Of String)
     Private oHost As Control
-    Private ReadOnly oAnswered As New HashSet(Of Form)
-    Private ReadOnly oSeen As New Dictionary(Of Form, Integer)
+    Private ReadOnly oTicks As New Dictionary(Of Form, Integer)
+    Private ReadOnly oPending As New Dictionary(Of Form, Object)
 
     Public Sub Run(ByVal body As Action)
         If oHost Is Nothing Then
@@ -41,6 +41,11 @@ Public Module Ui
                                            Catch ex As Exception
                                                oError = ex
                                            End Try
+                                           ' The windows go without closing, which would ask about
+                                           ' unsaved work and end the process.
+                                           For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                               oForm.Dispose()
+                                           Next
                                        End Sub))
         If oError IsNot Nothing Then ExceptionDispatchInfo.Capture(oError).Throw()
     End Sub
@@ -56,21 +61,27 @@ Public Module Ui
 
     Private Sub AnswerDialogs(ByVal sender As Object, ByVal e As EventArgs)
         For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If Not oForm.Modal OrElse Not oForm.Visible OrElse oAnswered.Contains(oForm) Then Continue For
+            If Not oForm.Modal OrElse Not oForm.Visible OrElse oForm.IsDisposed Then Continue For
             Dim oText As Reflection.FieldInfo = oForm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-            ' Other dialogs are answered once they are up: shown, or seen for two seconds.
-            If oText Is Nothing Then
-                If Not oSeen.ContainsKey(oForm) Then
-                    oSeen(oForm) = 0
-                    AddHandler oForm.Shown, Sub() oSeen(oForm) = 100
-                End If
-                oSeen(oForm) += 1
-                If oSeen(oForm) < 20 Then Continue For
+            ' A dialog is answered once it is up (a message box after three ticks, others once shown
+            ' or after two seconds), and again each second while it stays up.
+            If Not oTicks.ContainsKey(oForm) Then
+                oTicks(oForm) = 0
+                If oText Is Nothing Then AddHandler oForm.Shown, Sub() oTicks(oForm) = 20
+                AddHandler oForm.VisibleChanged, Sub()
+                                                     oTicks.Remove(oForm)
+                                                     oPending.Remove(oForm)
+                                                 End Sub
             End If
-            oAnswered.Add(oForm)
-            Dim oAnswer As Object = If(Answers.Count > 0, Answers.Dequeue(), Nothing)
+            oTicks(oForm) += 1
+            Dim iWait As Integer = If(oText Is Nothing, 20, 3)
+            If oTicks(oForm) < iWait OrElse (oTicks(oForm) - iWait) Mod 10 <> 0 Then Continue For
+            If Not oPending.ContainsKey(oForm) Then
+                oPending(oForm) = If(Answers.Count > 0, Answers.Dequeue(), Nothing)
+                If oText IsNot Nothing Then Shown.Add(CStr(oText.GetValue(oForm)))
+            End If
+            Dim oAnswer As Object = oPending(oForm)
             If oText IsNot Nothing Then
-                Shown.Add(CStr(oText.GetValue(oForm)))
                 If TypeOf oAnswer Is MsgBoxResult Then
                     oForm.DialogResult = CType(oAnswer, DialogResult)
                 Else
@@ -79,9 +90,11 @@ Public Module Ui
                     aButtons(Math.Min(iDefault, aButtons.Length - 1)).PerformClick()
                 End If
             ElseIf TypeOf oAnswer Is Action(Of Form) Then
-                ' Posted, so that the boxes the action opens are answered too.
+                ' Posted once, so that the boxes the action opens are answered too.
+                oPending(oForm) = "posted"
                 oHost.BeginInvoke(oAnswer, oForm)
             ElseIf TypeOf oAnswer Is String Then
+                If CStr(oAnswer) = "posted" Then Continue For
                 Dim oBox As Control = Find(oForm, Function(c) TypeOf c Is TextBox OrElse (c.GetType() Is GetType(ComboBox) AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown))
                 oBox.Text = CStr(oAnswer)
                 CType(Find(oForm, Function(c) TypeOf c Is Button AndAlso (CType(c, Button).DialogResult = DialogResult.OK OrElse c.Text.Replace("&", "") = "Open" OrElse c.Text.Replace("&", "") = "Save")), Button).PerformClick()
@@ -89,9 +102,9 @@ Public Module Ui
                 oForm.DialogResult = DialogResult.Cancel
             End If
         Next
-        oAnswered.RemoveWhere(Function(f) Not f.Visible)
-        For Each oForm As Form In oSeen.Keys.Where(Function(f) Not f.Visible).ToList()
-            oSeen.Remove(oForm)
+        For Each oForm As Form In oTicks.Keys.Where(Function(f) f.IsDisposed OrElse Not f.Visible).ToList()
+            oTicks.Remove(oForm)
+            oPending.Remove(oForm)
         Next
     End Sub
 

@@ -623,14 +623,14 @@ Partial Public Class frmMain
     Private Sub btnPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrint.Click
         Dim dlgPrint As New PrintDialog
         dlgPrint.Document = PrintDocument1
-        If dlgPrint.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            Try
+        Try
+            If dlgPrint.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                 iPrintLine = 0
                 PrintDocument1.Print()
-            Catch ex As Exception
-                MsgBox("Unable to print your results!" & vbNewLine & vbNewLine & ex.Message, MsgBoxStyle.Exclamation, "FenreRel - Print Failed")
-            End Try
-        End If
+            End If
+        Catch ex As Exception
+            MsgBox("Unable to print your results!" & vbNewLine & vbNewLine & ex.Message, MsgBoxStyle.Exclamation, "FenreRel - Print Failed")
+        End Try
     End Sub
 
     ''' <summary>
