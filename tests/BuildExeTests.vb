@@ -10,14 +10,18 @@ Public Class BuildExeTests
         Return Process.Start(oInfo)
     End Function
 
-    ''' <summary>The command line of the player that a ckz_ folder under sTemp runs, once it runs.</summary>
+    ''' <summary>The command line of the player that a ckz_ folder under sTemp runs, once it has run a while.</summary>
     Private Function PlayerCommandLine(ByVal sTemp As String) As String
         For i As Integer = 1 To 100
             For Each sProc As String In Directory.GetDirectories("/proc")
                 Try
                     Dim sLine As String = File.ReadAllText(Path.Combine(sProc, "cmdline")).Replace(vbNullChar, " ")
                     If sLine.Contains("FenreRel1.exe") AndAlso sLine.Contains(sTemp) = False AndAlso File.ReadAllText(Path.Combine(sProc, "environ")).Contains("TMPDIR=" & sTemp) Then
-                        Process.GetProcessById(CInt(Path.GetFileName(sProc))).Kill()
+                        ' A player that could not start would be gone within these seconds.
+                        Dim oPlayer As Process = Process.GetProcessById(CInt(Path.GetFileName(sProc)))
+                        Threading.Thread.Sleep(4000)
+                        If oPlayer.HasExited Then Return "exited"
+                        oPlayer.Kill()
                         Return sLine
                     End If
                 Catch ex As Exception
@@ -42,8 +46,10 @@ Public Class BuildExeTests
 
                    Using oExe As Process = RunExe(Path.Combine(sFolder, "capitals.exe"), sFolder)
                        Dim sLine As String = PlayerCommandLine(sFolder)
-                       Assert.Contains("./FenreRel1.exe capitals.ezqt -/sceq/-", sLine)
+                       Assert.Contains("./FenreRel1.exe capitals.ezqt-/sceq/-", sLine)
                    End Using
+                   ' The player unpacks the quiz it opened into the temp folder.
+                   Assert.NotEmpty(Directory.GetFiles(sFolder, "eztester.eztest", SearchOption.AllDirectories))
                    Dim sUnpacked As String = Directory.GetDirectories(sFolder, "ckz_*").Single()
                    Assert.True(File.Exists(Path.Combine(sUnpacked, "capitals.ezqt")))
                    Assert.True(File.Exists(Path.Combine(sUnpacked, "ICSharpCode.SharpZipLib.dll")))

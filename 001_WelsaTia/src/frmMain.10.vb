@@ -707,11 +707,15 @@ Partial Public Class frmMain 'Re-open original class with just the methods added
             zipChilkat.UnlockComponent(sChilkatUnlock)
             zipChilkat.NewZip(sExeFile)
             zipChilkat.AutoRun = "FenreRel1.exe"
-            zipChilkat.AutoRunParams = """" & Path.GetFileName(sLastOpenedFile) & """ -/sceq/-"
-            bBuilt = zipChilkat.AppendOneFileOrDir(Path.Combine(sPlayerPath, "FenreRel1.exe"), False) _
-                AndAlso zipChilkat.AppendOneFileOrDir(Path.Combine(sPlayerPath, "ICSharpCode.SharpZipLib.dll"), False) _
-                AndAlso zipChilkat.AppendOneFileOrDir(sLastOpenedFile, False) _
-                AndAlso zipChilkat.WriteExe(sExeFile)
+            ' The switch follows the name without a space: the player strips it from its command
+            ' line and opens what is left, which must then be the file name exactly.
+            zipChilkat.AutoRunParams = """" & Path.GetFileName(sLastOpenedFile) & """-/sceq/-"
+            ' The player, its settings file and the libraries it loads, then the quiz.
+            bBuilt = True
+            For Each sPlayerFile As String In {"FenreRel1.exe", "FenreRel1.exe.config", "ICSharpCode.SharpZipLib.dll", "System.Resources.Extensions.dll", "System.Memory.dll", "System.Buffers.dll", "System.Numerics.Vectors.dll", "System.Runtime.CompilerServices.Unsafe.dll"}
+                bBuilt = bBuilt AndAlso zipChilkat.AppendOneFileOrDir(Path.Combine(sPlayerPath, sPlayerFile), False)
+            Next
+            bBuilt = bBuilt AndAlso zipChilkat.AppendOneFileOrDir(sLastOpenedFile, False) AndAlso zipChilkat.WriteExe(sExeFile)
         Catch ex As Exception
             zipChilkat.LastErrorText = ex.Message
         End Try
