@@ -7,6 +7,7 @@ Public Class PackageTests
     Public Sub APackageWrittenByTheBuilderOpensInThePlayerWithTheSameQuestions()
         Ui.Run(Sub()
                    Dim frm As WelsaTia.frmMain = NewBuilder()
+                   frm.txtImage.Text = MakeImage(Path.Combine(TempFolder(), "map.png"), 64, 48)
                    TypeQuiz(frm)
                    Dim sFile As String = WritePackage(frm, Path.Combine(TempFolder(), "capitals.ezqt"))
                    Assert.True(File.ReadAllBytes(sFile).Take(2).SequenceEqual({CByte(80), CByte(75)}))
@@ -18,6 +19,8 @@ Public Class PackageTests
                    Assert.Equal("Capital of Italy?", oPlayer.lblQuestion.Text)
                    Assert.Equal("Milan", oPlayer.txtAnswer2.Text)
                    Assert.False(oPlayer.txtAnswer3.Visible)
+                   oPlayer.LoadQuestion(1)
+                   Assert.Equal(64, FenreRel1.My.MyProject.Forms.frmImage.picImage.Image.Width)
                End Sub)
     End Sub
 

@@ -210,4 +210,30 @@ Public Class PlayerTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub AQuestionShowsItsImagesBesideTheWindowAndAClickZoomsOne()
+        Ui.Run(Sub()
+                   Dim sFile As String = WriteQuiz("")
+                   MakeImage(Path.Combine(Path.GetDirectoryName(sFile), "one.png"), 200, 150)
+                   MakeImage(Path.Combine(Path.GetDirectoryName(sFile), "two.png"), 300, 250)
+                   File.WriteAllText(sFile, File.ReadAllText(sFile).Replace("<item key=""correct"" value=""2"" />", "<item key=""correct"" value=""2"" /><item key=""image"" value=""one.png"" /><item key=""image2"" value=""two.png"" />"))
+                   Dim frm As FenreRel1.frmMain = NewPlayer(sFile, True)
+                   frm.btnBegin.PerformClick()
+                   Dim oImage As FenreRel1.frmImage = FenreRel1.My.MyProject.Forms.frmImage
+                   Dim oImage2 As FenreRel1.frmImage2 = FenreRel1.My.MyProject.Forms.frmImage2
+                   Assert.True(oImage.Visible And oImage2.Visible)
+                   Assert.False(FenreRel1.My.MyProject.Forms.frmImage3.Visible)
+                   Assert.Equal(New Drawing.Point(frm.Left + frm.Width + 10, frm.Top), oImage.Location)
+                   Assert.Equal(oImage.Top + oImage.Height + 10, oImage2.Top)
+                   Assert.Equal(300, oImage2.picImage.Image.Width)
+                   Click(oImage2.picImage)
+                   Assert.Equal("Cursors.Cross", oImage2.picImageCursor)
+                   Click(oImage.picImage)
+                   Assert.Equal("Cursors.SizeAll", oImage2.picImageCursor)
+                   Assert.Equal("Cursors.Cross", oImage.picImageCursor)
+                   Answer(frm, frm.txtAnswer2)
+                   Assert.False(oImage.Visible Or oImage2.Visible)
+               End Sub)
+    End Sub
+
 End Class

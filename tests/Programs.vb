@@ -26,9 +26,12 @@ Public Module Programs
         Return frm
     End Function
 
-    ''' <summary>A player main window loading sFile as its file dialog is answered with it.</summary>
-    Public Function NewPlayer(ByVal sFile As String) As FenreRel1.frmMain
-        Dim frm As New FenreRel1.frmMain()
+    ''' <summary>
+    ''' A player main window loading sFile as its file dialog is answered with it: a new one, or
+    ''' with bOwn the player's own (the one its image windows work with).
+    ''' </summary>
+    Public Function NewPlayer(ByVal sFile As String, Optional ByVal bOwn As Boolean = False) As FenreRel1.frmMain
+        Dim frm As FenreRel1.frmMain = If(bOwn, FenreRel1.My.MyProject.Forms.frmMain, New FenreRel1.frmMain())
         Ui.Answers.Enqueue(sFile)
         frm.Show()
         Ui.Pump()

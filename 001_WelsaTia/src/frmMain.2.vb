@@ -343,7 +343,7 @@ Partial Public Class frmMain
             If Trim(sPath) = "" Then Return
             If Not File.Exists(sPath) Then Return
 
-            Dim oImage As Image = Image.FromFile(sPath)
+            Dim oImage As Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(sPath)))
             Dim newimg As Bitmap = New Bitmap(oImage.Width, oImage.Height)
             Dim g As Graphics = Graphics.FromImage(newimg)
 

@@ -71,7 +71,7 @@ Partial Public Class frmMain
             Dim picTemp As Bitmap
             ' The image is copied into a new bitmap and the original disposed, because
             ' Image.FromFile keeps the file locked while the image lives.
-            Dim b As Image = Image.FromFile(sPath)
+            Dim b As Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(sPath)))
             picTemp = New Bitmap(b.Width, b.Height)
 
             Dim g As Graphics = Graphics.FromImage(picTemp)
