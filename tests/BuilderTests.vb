@@ -18,6 +18,13 @@ Public Class BuilderTests
                    ' Moving the main window takes the image windows along.
                    frm.Left += 40
                    Assert.Equal(frm.Left + frm.Width + 10, Forms.frmImage3.Left)
+                   ' The start sets up a new quiz: no prompt about answers 4 to 6, and a Quiz ID.
+                   TypeQuestion(frm, "Q1", 1, "a", "b", "c")
+                   frm.btnNext.PerformClick()
+                   Assert.Empty(Ui.Shown)
+                   Dim sFile As String = WritePackage(frm, Path.Combine(TempFolder(), "new.ezqt"))
+                   NewBuilder().LoadQuestions(sFile, True)
+                   Assert.Matches("Old Quiz ID: [0-9A-F]{32}\r", Ui.Shown.Last())
                End Sub)
     End Sub
 

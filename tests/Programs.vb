@@ -14,7 +14,6 @@ Public Module Programs
             frm.Show()
             Ui.Pump()
         End If
-        frm.ResetAll()
         Return frm
     End Function
 

@@ -124,6 +124,9 @@ OnceAgain:
             bRegistered = False
         End Try
 
+        ' The empty quiz is set up as New does, before any command-line package is loaded.
+        ResetAll()
+
         Dim bSmallMenus As Boolean = UpdateMenus()
         Call ManageMRU("", False)
 
