@@ -288,7 +288,7 @@ Public Class BuilderTests
     End Sub
 
     <Fact>
-    Public Sub CsvRowsKeepTheirQuotesCommasAndLineBreaksThroughExportAndImport()
+    Public Sub CsvRowsKeepTheirQuotesCommasAndLineBreaksThroughExportAndImportAndImportAppendsOrReplaces()
         Ui.Run(Sub()
                    Dim alRow As New ArrayList From {New DictionaryEntry("question", "Say ""hi"", then go"), New DictionaryEntry("correct", 2),
                                                     New DictionaryEntry("description", "two" & vbCrLf & "lines")}
@@ -305,6 +305,27 @@ Public Class BuilderTests
                                                               f.DialogResult = DialogResult.Cancel
                                                           End Sub))
                    Assert.Equal(DialogResult.Cancel, oMapping.ShowDialog())
+
+                   ' Import is for registered copies: this part begins behind that check.
+                   Dim frm As WelsaTia.frmMain = NewBuilder()
+                   TypeQuiz(frm)
+                   File.WriteAllText(sFile, "Capital of Peru?,Lima,Cusco,,,,,1," & vbCrLf & "Capital of Chile?,Quito,Santiago,,,,,2," & vbCrLf)
+                   WelsaTia.modRegister.bRegistered = True
+                   Try
+                       For Each bAppend As Boolean In {True, False}
+                           Ui.Answers.Enqueue(sFile)
+                           Ui.Answers.Enqueue(New Action(Of Form)(Sub(f)
+                                                                      CType(f, WelsaTia.frmImportCSV).chkAppend.Checked = bAppend
+                                                                      CType(f, WelsaTia.frmImportCSV).OK_Button.PerformClick()
+                                                                  End Sub))
+                           frm.mnuImport.PerformClick()
+                           Assert.Equal(If(bAppend, "Question 1 of 5", "Question 1 of 2"), frm.GroupBox3.Text)
+                       Next
+                   Finally
+                       WelsaTia.modRegister.bRegistered = False
+                   End Try
+                   Assert.Equal("Capital of Peru?", frm.txtQuestion.Text)
+                   Assert.Equal("Capitals", frm.txtTitle.Text)
                End Sub)
     End Sub
 

@@ -101,6 +101,7 @@ Partial Public Class frmMain
                 Dim iColCorrect As Integer = 7
                 Dim iColDescription As Integer = 8
                 Dim bImportIncorrect As Boolean = False
+                Dim bAppend As Boolean = True
                 Dim objFrm As frmImportCSV = New frmImportCSV
                 With objFrm
                     .alCSV = CType(alCSV.Clone, ArrayList)
@@ -128,8 +129,16 @@ Partial Public Class frmMain
                     iColCorrect = .colCorrect.DisplayIndex
                     iColDescription = .colDescription.DisplayIndex
                     bImportIncorrect = .chkImportIncorrect.Checked
+                    bAppend = .chkAppend.Checked
                     .Dispose()
                 End With
+
+                ' With Append unticked the imported questions replace the current ones, and the
+                ' quiz settings stay as they are.
+                If bAppend = False Then
+                    ClearQuestions()
+                    iTotalQuestions = 0
+                End If
 
                 'import the questions
                 ShowStatus("Importing Questions from CSV file", True, True, True)
@@ -249,7 +258,7 @@ Partial Public Class frmMain
                         iCountImported += 1
                     End If
                 Next
-                If iCountImported > 0 Then
+                If iCountImported > 0 Or bAppend = False Then
                     'set up the form
                     iCurrentQuestion = 0
                     LoadQuestion(1)

@@ -362,16 +362,10 @@ Partial Public Class frmMain
 
     End Sub
 
-    Public Sub ResetAll()
-
-        bLoadingQuestions = False
-
-        ' Stays True while controls and fields are cleared, and is set back to False only at the
-        ' end.
-        bResetting = True
-
-        sGUID = System.Guid.NewGuid.ToString().ToUpper().Replace("-", "") & "_" & Replace(FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).ProductVersion, ".", "")
-
+    ''' <summary>
+    ''' Blanks every question slot of the parallel arrays; the quiz settings are left as they are.
+    ''' </summary>
+    Private Sub ClearQuestions()
         Dim i
         For i = 0 To 3000
 
@@ -392,6 +386,19 @@ Partial Public Class frmMain
             aImages3(i) = ""
 
         Next
+    End Sub
+
+    Public Sub ResetAll()
+
+        bLoadingQuestions = False
+
+        ' Stays True while controls and fields are cleared, and is set back to False only at the
+        ' end.
+        bResetting = True
+
+        sGUID = System.Guid.NewGuid.ToString().ToUpper().Replace("-", "") & "_" & Replace(FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).ProductVersion, ".", "")
+
+        ClearQuestions()
 
         btnTest.Enabled = False
 
