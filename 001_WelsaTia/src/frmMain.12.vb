@@ -112,7 +112,10 @@ Partial Public Class frmMain
                     End If
                     ShowStatus("", False, True, True)
                     ' Cancelling the mapping dialog leaves the quiz unchanged.
-                    If .ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then Exit Sub
+                    If .ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then
+                        .Dispose()
+                        Exit Sub
+                    End If
 
                     iStartRow = CType(.numStartRow.Value, Integer)
                     bWantsUpdate = .chkIgnoreDupes.Checked
@@ -232,7 +235,7 @@ Partial Public Class frmMain
                         End If
 
                         de = CType(alRow.Item(iColQuestion), DictionaryEntry)
-                        aQuestions(iTotalQuestions + 1) = CType(de.Value, String)
+                        aQuestions(iTotalQuestions + 1) = Trim(CType(de.Value, String))
                         de = CType(alRow.Item(iColAnswer1), DictionaryEntry)
                         aAnswer1(iTotalQuestions + 1) = CType(de.Value, String)
                         de = CType(alRow.Item(iColAnswer2), DictionaryEntry)

@@ -63,7 +63,7 @@ Public Class frmImportCSV
                                 sDesc = sDesc & IIf(sDesc = "", "", ",") & alColumns(i)
                             End If
                         Next
-                        If sDesc <> "" Then al.Add(sDesc)
+                        al.Add(sDesc)
                         alColumns = al
                     End If
                     Dim sItems(8) As String

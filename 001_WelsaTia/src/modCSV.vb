@@ -74,51 +74,27 @@ AddLine:
                     For Each s As String In line
                         Dim sCheck As String = s
 
-                        ' Splitting on quote characters makes quoted and unquoted text alternate.
-                        ' Empty pieces are dropped, so text like "x","y" gives x, comma, y.
-                        Dim iSSplit As String() = sCheck.Replace("""""", sReplaceQuote).Split("""".ToCharArray(), StringSplitOptions.RemoveEmptyEntries)
+                        ' Splitting on quote characters makes the text outside and inside quotes
+                        ' alternate: even pieces lie outside, odd pieces inside. An empty outside
+                        ' piece between two inside pieces stands for a doubled quote, so "" alone
+                        ' is an empty field and "a""b" is a"b.
+                        Dim iSSplit As String() = sCheck.Split("""".ToCharArray())
 
                         ' A line with no quotes skips this pass and is split on every comma.
                         If iSSplit.Length > 1 Then
                             sCheck = ""
 
-                            Dim lQCount As Integer = 0
-
                             For j = 0 To iSSplit.Length - 1
-                                lQCount += 1
                                 Dim sCheckPiece As String = iSSplit(j)
 
-                                ' A piece that is only a comma lies between two quoted fields and
-                                ' is dropped, because the join adds the separator again.
-                                If lQCount Mod 2 = 0 And sCheckPiece = "," Then
-                                    Continue For
+                                ' Commas in quoted pieces become the comma placeholder, so the
+                                ' split at the next comma only cuts between fields.
+                                If j Mod 2 = 1 Then
+                                    sCheckPiece = sCheckPiece.Replace(",", sReplaceComma)
+                                ElseIf sCheckPiece = "" And j > 0 And j < iSSplit.Length - 1 Then
+                                    sCheckPiece = sReplaceQuote
                                 End If
-
-                                Dim bOnlyCommas As Boolean = True
-                                For k = 0 To sCheckPiece.Length - 1
-                                    If sCheckPiece.Substring(k, 1) <> "," Then
-                                        bOnlyCommas = False
-                                        Exit For
-                                    End If
-                                Next
-                                If lQCount Mod 2 = 0 And sCheckPiece <> "," Then
-                                    bOnlyCommas = True
-                                End If
-                                ' One leading and one trailing comma are removed because the join
-                                ' supplies them. For example, "a," becomes "a".
-                                If sCheckPiece.StartsWith(",") Then
-                                    sCheckPiece = sCheckPiece.Substring(1)
-                                End If
-                                If sCheckPiece.EndsWith(",") Then
-                                    sCheckPiece = sCheckPiece.Substring(0, sCheckPiece.Length - 1)
-                                End If
-
-                                ' Commas in pieces that aren't all commas become the comma
-                                ' placeholder, so the split at the next comma only cuts between
-                                ' fields.
-                                sCheck &= IIf(sCheck = "", "", ",") & IIf(bOnlyCommas = False, sCheckPiece.Replace(",", sReplaceComma), sCheckPiece)
-
-
+                                sCheck &= sCheckPiece
                             Next
                         End If
 
@@ -151,11 +127,13 @@ AddLine:
                         If bUseLineOneAsColumnKeys = True And lRowCount = 1 Then
                             alColumnKeys = New ArrayList
                             For Each c As String In alColumns
-                                ' Header names must be unique, or the read fails.
-                                If alColumnKeys.Contains(Trim(c)) Then
+                                ' Header names must be unique, or the read fails. They are compared
+                                ' as they are stored, with quotes and line breaks restored.
+                                Dim sKey As String = Trim(c.Replace("""", "").Replace(sReplaceQuote, """").Replace(sReplaceLineBreak, vbCrLf))
+                                If alColumnKeys.Contains(sKey) Then
                                     Throw New Exception("Duplicate column header!")
                                 Else
-                                    alColumnKeys.Add(Trim(c.Replace("""", "").Replace(sReplaceQuote, """").Replace(sReplaceLineBreak, vbCrLf)))
+                                    alColumnKeys.Add(sKey)
                                 End If
                             Next
                         ElseIf bUseLineOneAsColumnKeys = True And lRowCount > 1 Then
@@ -237,9 +215,10 @@ AddLine:
             Dim bAddedHeaderDummy As Boolean = False
 
             sw = New StreamWriter(sFile)
-            ' A lone row is added to the caller's list a second time, so it can supply both the
-            ' header line and the data line.
+            ' A lone row is added a second time to a copy of the caller's list, so it can supply
+            ' both the header line and the data line.
             If alValues.Count = 1 And bUseKeysAsColumnHeaders Then
+                alValues = CType(alValues.Clone(), ArrayList)
                 alValues.Add(alValues.Item(0))
                 bAddedHeaderDummy = True
             End If
@@ -262,7 +241,7 @@ AddLine:
                         For Each s As String In alTempRowArray
                             ' Quotes inside a value are doubled. For example, a"b is written as
                             ' "a""b".
-                            sTempLineString &= IIf(sTempLineString = "", "", ",") & IIf(s.Contains(" ") Or s.Contains(",") Or s.Contains(""""), """" & s.Replace("""", """""") & """", s)
+                            sTempLineString &= IIf(sTempLineString = "", "", ",") & IIf(s.Contains(" ") Or s.Contains(",") Or s.Contains("""") Or s.Contains(Chr(13)) Or s.Contains(Chr(10)), """" & s.Replace("""", """""") & """", s)
                         Next
                         If Trim(sTempLineString) <> "" Then
                             ' The last line gets no trailing line break.
@@ -277,7 +256,8 @@ AddLine:
                     End If
 
                     For Each i In CType(al, ArrayList)
-                        alTempRowArray.Add(i.Value)
+                        ' An unset value is written as an empty field.
+                        alTempRowArray.Add(IIf(i.Value Is Nothing, "", i.Value))
                     Next
                     For Each s As String In alTempRowArray
                         ' With bQuoteAll set, every non-empty value is quoted. Empty values stay
