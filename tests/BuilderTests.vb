@@ -137,6 +137,20 @@ Public Class BuilderTests
                    Ui.Answers.Enqueue(MsgBoxResult.Yes)
                    Forms.frmImage.Button2.PerformClick()
                    Assert.Equal("", frm.txtImage.Text)
+
+                   ' Images of one name from two folders each keep their own picture in the package.
+                   Dim oQuiz As WelsaTia.frmMain = NewBuilder()
+                   Dim sOther As String = MakeImage(Path.Combine(Directory.CreateDirectory(Path.Combine(sFolder, "other")).FullName, "one.png"), 100, 80)
+                   For Each sPicture As String In {sImage, sOther}
+                       TypeQuestion(oQuiz, sPicture, 1, "a", "b")
+                       oQuiz.txtImage.Text = sPicture
+                       oQuiz.btnNext.PerformClick()
+                   Next
+                   Dim oOpened As WelsaTia.frmMain = NewBuilder()
+                   oOpened.LoadQuestions(WritePackage(oQuiz, Path.Combine(sFolder, "images.ezqt")))
+                   Assert.Equal(300, Forms.frmImage.picImage.Image.Width)
+                   oOpened.btnNext.PerformClick()
+                   Assert.Equal(100, Forms.frmImage.picImage.Image.Width)
                End Sub)
     End Sub
 
@@ -298,13 +312,20 @@ Public Class BuilderTests
                    Assert.Equal(2, alRead.Count)
                    Dim aValues = CType(alRead(1), ArrayList).Cast(Of DictionaryEntry).Select(Function(d) CStr(d.Value)).ToArray()
                    Assert.Equal({"Say ""hi"", then go", "2", "two" & vbCrLf & "lines"}, aValues)
+                   ' Unquoted fields before a quoted one, an empty quoted field, commas at the edge of
+                   ' a quoted field and blank columns past the ninth.
+                   File.WriteAllText(sFile, "a,b,""c,d""" & vbCrLf & "x,"""",y" & vbCrLf & """a,"",b" & vbCrLf & "Capital of Peru?,Lima,Cusco,,,,,1,,,")
+                   alRead = WelsaTia.modCSV.ReadCSV(sFile, False, False, False, False)
+                   Assert.Equal({"a|b|c,d", "x||y", "a,|b", "Capital of Peru?|Lima|Cusco|||||1|||"}, alRead.Cast(Of ArrayList).Select(Function(r) String.Join("|", r.Cast(Of DictionaryEntry).Select(Function(d) CStr(d.Value)))).ToArray())
 
                    Dim oMapping As New WelsaTia.frmImportCSV With {.alCSV = alRead}
+                   Dim sPreview As String = ""
                    Ui.Answers.Enqueue(New Action(Of Form)(Sub(f)
-                                                              Assert.Equal("question", oMapping.lvPreview.Items(0).SubItems(0).Text)
+                                                              sPreview = String.Join("|", oMapping.lvPreview.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
                                                               f.DialogResult = DialogResult.Cancel
                                                           End Sub))
                    Assert.Equal(DialogResult.Cancel, oMapping.ShowDialog())
+                   Assert.Equal("a|x|a,|Capital of Peru?", sPreview)
 
                    ' Import is for registered copies: this part begins behind that check.
                    Dim frm As WelsaTia.frmMain = NewBuilder()

@@ -635,13 +635,17 @@ Partial Public Class frmMain 'Re-open original class with just the methods added
         open1.Filter = "Images (*.gif;*.jpg;*.jpeg;*.png;*.ico;*.bmp;*.dib)|*.gif;*.jpg;*.jpeg;*.png;*.ico;*.bmp;*.dib|All Files (*.*)|*.*"
         If open1.FileName = "OpenFileDialog1" Then open1.FileName = ""
         If open1.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Call LoadImageClone(open1.FileName, frmImage.picImage)
+            ' As with images 2 and 3, a file that fails to load leaves txtImage unchanged.
             Try
-                open1.InitialDirectory = Path.GetDirectoryName(open1.FileName)
-                Call SaveSetting("Jane Sample\FenreRel", "Settings", "LastPathImages", open1.InitialDirectory)
+                Call LoadImageClone(open1.FileName, frmImage.picImage)
+                Try
+                    open1.InitialDirectory = Path.GetDirectoryName(open1.FileName)
+                    Call SaveSetting("Jane Sample\FenreRel", "Settings", "LastPathImages", open1.InitialDirectory)
+                Catch ex As Exception
+                End Try
+                txtImage.Text = open1.FileName
             Catch ex As Exception
             End Try
-            txtImage.Text = open1.FileName
         End If
     End Sub
 

@@ -194,9 +194,9 @@ Partial Public Class frmMain
             r = New System.Random(System.DateTime.Now.Millisecond())
             Dim szReturn As String
             szReturn = ""
-            ' The loop runs from 0 to intLen inclusive, so it yields intLen + 1 letters. For
-            ' example, intLen = 8 gives 9 characters.
-            For intLoopCount = 0 To intLen
+            ' The loop runs from 1 to intLen inclusive, so it yields intLen letters. For example,
+            ' intLen = 8 gives 8 characters.
+            For intLoopCount = 1 To intLen
                 ' NextDouble is below 1, so 26 * NextDouble + 65 truncates to a value from 65 to
                 ' 90, which gives only the uppercase letters A to Z.
                 szReturn &= Chr(Int((26 * r.NextDouble()) + 65))

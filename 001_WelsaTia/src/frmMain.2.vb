@@ -201,6 +201,8 @@ Partial Public Class frmMain
     Public Function EmailResults(ByVal sResults As String) As Boolean
         Dim sThisUser As String = Environment.UserName
         Dim sThisMachine As String = Environment.MachineName
+        Dim myMessage As System.Net.Mail.MailMessage = Nothing
+        Dim SmtpMail = Nothing
 
         Try
 
@@ -208,8 +210,7 @@ Partial Public Class frmMain
 
                 sEmailResultsTo = Trim(Replace(Trim(Replace(Trim(sEmailResultsTo), ",", ";")), " ", ";"))
 
-                Dim myMessage As New System.Net.Mail.MailMessage()
-                Dim SmtpMail
+                myMessage = New System.Net.Mail.MailMessage()
 
                 With myMessage
 
@@ -230,6 +231,7 @@ Partial Public Class frmMain
                             i += 1
                         Next
                     Else
+                        If InStr(sEmailResultsFrom, ";") > 0 Then .From = New System.Net.Mail.MailAddress(sEmailResultsTo)
                         .To.Add(sEmailResultsTo)
                     End If
 
@@ -284,6 +286,10 @@ Partial Public Class frmMain
             MsgBox("Test E-Mail Failed..." & vbCrLf & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Test E-Mail Failed!")
 
             Return False
+        Finally
+            ' The message with its view and the client's connection are let go either way.
+            If myMessage IsNot Nothing Then myMessage.Dispose()
+            If SmtpMail IsNot Nothing Then SmtpMail.Dispose()
         End Try
 
     End Function
@@ -333,32 +339,26 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' Copies the image into a new bitmap of the same size and disposes the original, so the file
-    ''' is not kept locked as Image.FromFile would keep it. A blank path or missing file returns
-    ''' with the picture box unchanged, and other errors are swallowed.
+    ''' is not kept locked as Image.FromFile would keep it. A blank path, a missing file or one
+    ''' that is no image throws and leaves the picture box unchanged, so the caller can show its
+    ''' fallback picture.
     ''' </summary>
     Sub LoadImageClone(ByVal sPath As String, ByVal picPicBox As PictureBox)
 
-        Try
+        If Not File.Exists(sPath) Then Throw New FileNotFoundException("The image file could not be found!", sPath)
 
-            If Trim(sPath) = "" Then Return
-            If Not File.Exists(sPath) Then Return
+        Dim oImage As Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(sPath)))
+        Dim newimg As Bitmap = New Bitmap(oImage.Width, oImage.Height)
+        Dim g As Graphics = Graphics.FromImage(newimg)
 
-            Dim oImage As Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(sPath)))
-            Dim newimg As Bitmap = New Bitmap(oImage.Width, oImage.Height)
-            Dim g As Graphics = Graphics.FromImage(newimg)
+        ' At 1:1 scale, nearest-neighbour copies pixels without smoothing.
+        g.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
+        g.PixelOffsetMode = Drawing2D.PixelOffsetMode.HighSpeed
+        g.DrawImage(oImage, 0, 0, oImage.Width, oImage.Height)
+        g.Dispose()
+        oImage.Dispose()
 
-            ' At 1:1 scale, nearest-neighbour copies pixels without smoothing.
-            g.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
-            g.PixelOffsetMode = Drawing2D.PixelOffsetMode.HighSpeed
-            g.DrawImage(oImage, 0, 0, oImage.Width, oImage.Height)
-            g.Dispose()
-            oImage.Dispose()
-
-            picPicBox.Image = newimg
-
-        Catch ex As Exception
-
-        End Try
+        picPicBox.Image = newimg
 
     End Sub
 

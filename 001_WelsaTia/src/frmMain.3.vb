@@ -65,6 +65,7 @@ Partial Public Class frmMain
         bIsNew = False
         bIsSaving = True
 
+        Dim sTempPath As String = ""
         Try
             sMissingOptions = ""
 
@@ -116,7 +117,6 @@ Partial Public Class frmMain
             Dim sTempName As String
             Dim sTempName2 As String
             Dim sTempName3 As String
-            Dim sTempPath As String
 
             sTempName = ""
             sTempName2 = ""
@@ -194,22 +194,23 @@ Partial Public Class frmMain
             Dim aImgTemp(3000) As String
             Dim aImgTemp2(3000) As String
             Dim aImgTemp3(3000) As String
+            Dim htImageNames As New Hashtable
             For i = 1 To 3000
                 aImgTemp(i) = ""
                 aImgTemp2(i) = ""
                 aImgTemp3(i) = ""
                 If Trim(aImages(i)) <> "" Then
-                    sTempName = Path.GetFileName(Trim(aImages(i)))
+                    sTempName = PackageImageName(Trim(aImages(i)), htImageNames)
                     aImgTemp(i) = sTempName
                     File.Copy(Trim(aImages(i)), sTempPath & sTempName, True)
                 End If
                 If Trim(aImages2(i)) <> "" Then
-                    sTempName2 = Path.GetFileName(Trim(aImages2(i)))
+                    sTempName2 = PackageImageName(Trim(aImages2(i)), htImageNames)
                     aImgTemp2(i) = sTempName2
                     File.Copy(Trim(aImages2(i)), sTempPath & sTempName2, True)
                 End If
                 If Trim(aImages3(i)) <> "" Then
-                    sTempName3 = Path.GetFileName(Trim(aImages3(i)))
+                    sTempName3 = PackageImageName(Trim(aImages3(i)), htImageNames)
                     aImgTemp3(i) = sTempName3
                     File.Copy(Trim(aImages3(i)), sTempPath & sTempName3, True)
                 End If
@@ -262,16 +263,6 @@ Partial Public Class frmMain
             fz.Password = Encoder(Join(aZPW.ToArray, "2"), True, 0, True, True, False)
             fz.CreateZip(sFileName, sTempPath, True, "", "")
 
-            If Trim(sTempPath) <> "" Then
-                Try
-                    If Mid(LCase(Path.GetDirectoryName(sTempPath)), 1, Len(Path.GetTempPath)) = LCase(Path.GetTempPath) Then
-                        Directory.Delete(sTempPath, True)
-                    End If
-                Catch ex2 As Exception
-
-                End Try
-            End If
-
             ManageMRU(sLastSaveFile, True)
 
 
@@ -292,7 +283,31 @@ Partial Public Class frmMain
             MsgBox(ex.Message, vbOKOnly + vbExclamation, "Unable to generate Quiz!")
             bIsSaving = False
             Return False
+        Finally
+            'The temp folder goes whether or not the package was written
+            If Trim(sTempPath) <> "" Then
+                Try
+                    If Mid(LCase(Path.GetDirectoryName(sTempPath)), 1, Len(Path.GetTempPath)) = LCase(Path.GetTempPath) Then
+                        Directory.Delete(sTempPath, True)
+                    End If
+                Catch ex2 As Exception
+
+                End Try
+            End If
         End Try
+    End Function
+
+    'The name an image is saved under in the package: its own file name, unless an image from
+    'another folder already has that name, when a number goes in front (pic.png, 2_pic.png...)
+    Private Function PackageImageName(ByVal sImage As String, ByVal htNames As Hashtable) As String
+        Dim sName As String = Path.GetFileName(sImage)
+        Dim iCount As Integer = 1
+        Do While htNames.ContainsKey(LCase(sName)) AndAlso LCase(htNames(LCase(sName))) <> LCase(sImage)
+            iCount += 1
+            sName = iCount & "_" & Path.GetFileName(sImage)
+        Loop
+        htNames(LCase(sName)) = sImage
+        Return sName
     End Function
 
     Public Sub ShowStatus(ByVal sText As String, Optional ByVal bShow As Boolean = True, Optional ByVal bPleaseWait As Boolean = True, Optional ByVal bShowWaitDots As Boolean = True)

@@ -83,16 +83,7 @@ Partial Public Class frmMain
                             Exit Sub
                         Else
                             iPWAttempts = iPWAttempts + 1
-                            Dim sTheHash As String = "jagmKrjWf/19zW/m7pc5yQ=="
-                            Dim sManagerHash As String = "zYGWT9OdNde1/X5kt99XaQ=="
-                            Dim bIsUnregisteredUsermanageResetOverride As Boolean = False
-                            If (bRegistered = True AndAlso sPWTmp = GenerateMD5(sRegisteredName.ToLower() & sRegisteredSerial.ToLower()) & GenerateMD5(sRegisteredSerial.ToLower() & sRegisteredName.ToLower())) Then
-                                bIsUnregisteredUsermanageResetOverride = True
-                            End If
-                            Dim sPWTmp2 As String
-                            sPWTmp2 = Encoder(sPWTmp, False, 0, True, True, False)
-                            If (sPWTmp = Encoder(sPWFromPackage, True, 0, True, True, False)) Or _
-                            GenerateHash(sPWTmp2) = sTheHash Or GenerateHash(sPWTmp2) = sManagerHash Or bIsUnregisteredUsermanageResetOverride = True Then
+                            If (sPWTmp = Encoder(sPWFromPackage, True, 0, True, True, False)) Then
                                 Exit Do
                             Else
                                 If (iPWAttempts >= 3) Then
@@ -190,10 +181,15 @@ Partial Public Class frmMain
                 Dim formatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter()
                 formatter.Binder = New QuizDataBinder()
 
-                aDataTable = CType(formatter.Deserialize(aFileStream), Hashtable)
-
-                ' Close the file.
-                aFileStream.Close()
+                ' A data file that can't be read leaves the table empty, and the package is
+                ' then taken as invalid below.
+                Try
+                    aDataTable = CType(formatter.Deserialize(aFileStream), Hashtable)
+                Catch ex As Exception
+                Finally
+                    ' Close the file.
+                    aFileStream.Close()
+                End Try
 
                 aCorrectAnswersCheck = CType(aDataTable("aCorrectAnswers"), ArrayList)
                 aQuestionsCheck = CType(aDataTable("aQuestions"), ArrayList)
@@ -290,7 +286,7 @@ Partial Public Class frmMain
         End Try
 
         If bIsEncrypted = True Then
-            If File.Exists(sTemporaryPath & "eztester.ezq") = False Then
+            If File.Exists(sTemporaryPath & "eztester.ezq") = False Or aQuestionsCheck Is Nothing Then
                 fValidEZQF = False
             End If
         End If
@@ -300,10 +296,16 @@ Partial Public Class frmMain
             MsgBox("The FenreRel Quiz Package File You Selected Is Invalid!", MsgBoxStyle.Critical, "FenreRel Builder - Invalid File Selected!")
             Try
                 If InStr(LCase(sTempFileName), LCase(Path.GetTempPath().ToString())) > 0 Then
-                    Directory.Delete(sTempFileName, True)
+                    File.Delete(sTempFileName)
+                End If
+                If InStr(LCase(sTemporaryPath), LCase(Path.GetTempPath().ToString())) > 0 Then
+                    Directory.Delete(sTemporaryPath, True)
                 End If
             Catch ex As Exception
             End Try
+
+            'Clean Up Everything
+            ResetAll()
         Else
 
             'Loading time - Get the info from the quiz package
@@ -327,7 +329,7 @@ Partial Public Class frmMain
                     Dim tmpVersionCheck As String
                     tmpVersionCheck = Replace(Trim(objReader.GetString("ezqt", "version", "")), ".", "")
                     If IsNumeric(tmpVersionCheck) = True Then
-                        If CDbl(tmpVersionCheck) <= Val(Replace(sPackageCurrentVersion, ".", "")) Then
+                        If New Version(Trim(objReader.GetString("ezqt", "version", ""))) <= New Version(CStr(sPackageCurrentVersion)) Then
                             'OK
                         Else
                             ShowStatus("", False, True, True)
@@ -475,7 +477,7 @@ Partial Public Class frmMain
                         sTmpAttemptLimit = tmpNumeric.ToString()
                     End If
                 Else
-                    tmpNumeric = numMaxQuestions.Minimum
+                    tmpNumeric = numCompleteAttempts.Minimum
                     sTmpAttemptLimit = tmpNumeric.ToString()
                 End If
                 numCompleteAttempts.Value = Val(sTmpAttemptLimit)

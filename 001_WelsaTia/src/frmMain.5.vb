@@ -360,7 +360,7 @@ Partial Public Class frmMain
                 ' length LoadPositioning checks. For example, Left 100, Top 50, Width 800, Height
                 ' 600, screen 0 and maximized give "00000064" "00000032" "00000320" "00000258"
                 ' "00000000" "00000002".
-                sPosition = Hex(sLeft).PadLeft(8, "0") & Hex([sTop]).PadLeft(8, "0") & Hex(sWidth).PadLeft(8, "0") & Hex(sHeight).PadLeft(8, "0") & Hex(sScreen).PadLeft(8, "0") & Hex(sWindowState).PadLeft(8, "0")
+                sPosition = Hex(CInt(sLeft)).PadLeft(8, "0") & Hex(CInt([sTop])).PadLeft(8, "0") & Hex(sWidth).PadLeft(8, "0") & Hex(sHeight).PadLeft(8, "0") & Hex(sScreen).PadLeft(8, "0") & Hex(sWindowState).PadLeft(8, "0")
                 ' SaveSetting writes under the current user's "VB and VBA Program Settings"
                 ' registry key.
                 SaveSetting("Altalix QuadeLor\FenreRel", "Settings", "Positioning", sPosition)

@@ -193,9 +193,14 @@ OnceAgain:
                 Catch ex As Exception
                     'won't load
                     ShowStatus("", False, True, True)
+                    MsgBox("Unable to open the FenreRel Quiz Package!" & vbCrLf & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "FenreRel Builder - Unable to Open Quiz Package!")
+                    If bCSCEQ Then
+                        Me.Close()
+                        Exit Sub
+                    End If
                 End Try
                 ' This is counted whenever the check above passed, even if LoadQuestions threw and
-                ' the error was swallowed.
+                ' only its message was shown.
                 iRegOpenCount += 1
             End If
         End If

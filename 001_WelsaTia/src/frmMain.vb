@@ -199,11 +199,13 @@ Partial Public Class frmMain
         'than the given text box (tb), shortens it.
         Try
             Dim rec As New System.Drawing.Size(tb.Width, 0)
-            ' ModifyString lets the measurement rewrite sPath with an ellipsis in the middle of
-            ' the path when it is wider than the text box. The same variable is returned either
-            ' way, so a short path comes back unchanged.
+            ' ModifyString lets the measurement rewrite the string in place with an ellipsis in
+            ' the middle of the path when it is wider than the text box, so it works on a copy and
+            ' the caller's string stays as it is. The part before the first null is returned, so a
+            ' short path comes back unchanged.
+            sPath = String.Copy(sPath)
             TextRenderer.MeasureText(sPath, tb.Font, rec, TextFormatFlags.ModifyString Or TextFormatFlags.PathEllipsis Or TextFormatFlags.SingleLine)
-            Return sPath
+            Return Split(sPath, vbNullChar)(0)
         Catch ex As Exception
             Return sPath
         End Try
