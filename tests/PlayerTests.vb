@@ -183,15 +183,18 @@ Public Class PlayerTests
                        Loop
                        SaveSetting("Jordan Sample\FenreRel", "Settings", "ResultsUploadURL", "http://127.0.0.1:" & iPort & "/frontend/results/postresults.php")
                        Dim oSmtp As New SmtpSink(25)
-                       Dim frm As FenreRel1.frmMain = NewPlayer(WriteQuiz("<item key=""emailresults"" value=""yes"" /><item key=""emailto"" value=""teacher@example.com"" /><item key=""smtpserver"" value=""127.0.0.1"" />",
+                       Dim frm As FenreRel1.frmMain = NewPlayer(WriteQuiz("<item key=""emailresults"" value=""yes"" /><item key=""emailto"" value=""teacher@example.com"" /><item key=""emailfrom"" value=""quiz@example.com;office@example.com"" /><item key=""smtpserver"" value=""127.0.0.1"" />",
                                                                           "<item key=""date"" value=""2026-12-01 10:00:00"" /><item key=""upload"" value=""yes"" /><item key=""authuser"" value=""Jane"" /><item key=""authkey"" value=""0123456789abcdef0123456789abcdef"" />"))
                        frm.btnBegin.PerformClick()
                        Answer(frm, frm.txtAnswer2)
                        Answer(frm, frm.txtAnswer2)
-                       Assert.Contains("Your Score: 50%", oSmtp.WaitForMessage())
-                       Dim sStored As String = File.ReadAllText(Directory.GetFiles(sResults).Single())
-                       Assert.Contains("<item key=""score"" value=""50"" />", sStored)
+                       ' With a list of senders the one recipient sends.
+                       Dim sMessage As String = oSmtp.WaitForMessage()
                        oServer.Kill()
+                       Dim sStored As String = File.ReadAllText(Directory.GetFiles(sResults).Single())
+                       Assert.Contains("From: teacher@example.com", sMessage)
+                       Assert.Contains("Your Score: 50%", sMessage)
+                       Assert.Contains("<item key=""score"" value=""50"" />", sStored)
                    End Using
                End Sub)
     End Sub

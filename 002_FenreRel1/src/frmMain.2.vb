@@ -71,16 +71,19 @@ Partial Public Class frmMain
             Dim picTemp As Bitmap
             ' The image is copied into a new bitmap and the original disposed, because
             ' Image.FromFile keeps the file locked while the image lives.
-            Dim b As Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(sPath)))
-            picTemp = New Bitmap(b.Width, b.Height)
+            Using b As Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(sPath)))
+                picTemp = New Bitmap(b.Width, b.Height)
 
-            Dim g As Graphics = Graphics.FromImage(picTemp)
-            g.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
-            g.PixelOffsetMode = Drawing2D.PixelOffsetMode.HighSpeed
-            g.DrawImage(b, 0, 0, b.Width, b.Height)
-            g.Dispose()
-            b.Dispose()
+                Dim g As Graphics = Graphics.FromImage(picTemp)
+                g.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
+                g.PixelOffsetMode = Drawing2D.PixelOffsetMode.HighSpeed
+                g.DrawImage(b, 0, 0, b.Width, b.Height)
+                g.Dispose()
+            End Using
+            ' The picture it replaces is let go.
+            Dim oOldImage As Image = picPicBox.Image
             picPicBox.Image = picTemp
+            If oOldImage IsNot Nothing Then oOldImage.Dispose()
         Catch ex As Exception
         End Try
     End Sub
@@ -113,6 +116,8 @@ Partial Public Class frmMain
         ' The counter is raised before each attempt and never reset here. Starting from zero, a
         ' failing send is tried four times in all, and later calls get fewer retries.
         iEmailTries += 1
+        Dim msg As MailMessage = Nothing
+        Dim client As Object = Nothing
 
         Try
 
@@ -127,8 +132,7 @@ Partial Public Class frmMain
                 sEmailResultsTo = Replace(sEmailResultsTo, ",", ";")
 
 
-                Dim msg As MailMessage = New MailMessage()
-                Dim client As Object
+                msg = New MailMessage()
                 With msg
                     If InStr(sEmailResultsFrom, ";") <= 0 Then .From = New MailAddress(sEmailResultsFrom)
                     If InStr(sEmailResultsTo, ";") Then
@@ -142,6 +146,7 @@ Partial Public Class frmMain
                             iCount += 1
                         Next
                     Else
+                        If InStr(sEmailResultsFrom, ";") > 0 Then .From = New MailAddress(Trim(sEmailResultsTo))
                         .To.Add(sEmailResultsTo)
                     End If
 
@@ -191,6 +196,10 @@ Partial Public Class frmMain
             ' mail went out.
             If iEmailTries <= 3 Then EmailResults(sResults, sResultsHTML)
             Exit Sub
+        Finally
+            ' The message with its views and the client's connection are let go either way.
+            If msg IsNot Nothing Then msg.Dispose()
+            If client IsNot Nothing Then client.Dispose()
         End Try
 
     End Sub

@@ -28,7 +28,7 @@ Partial Public Class frmMain
         Try
 
             'break on paragraphs
-            asNewline = sText.Split(vbCrLf)
+            asNewline = Split(sText, vbCrLf)
             sNew = ""
             sWorkingString = ""
 
@@ -71,9 +71,12 @@ Partial Public Class frmMain
 
                 End If
 
+                ' Each paragraph keeps its own line break, so the original lines stay apart.
+                sNew &= vbCrLf
             Next
 
-            TextWrap = Replace(sNew, vbCrLf, vbCrLf)
+            ' The break after the last paragraph was not in the text.
+            TextWrap = Mid(sNew, 1, Len(sNew) - Len(vbCrLf))
 
         Catch e As Exception
 

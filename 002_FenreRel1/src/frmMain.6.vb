@@ -126,11 +126,16 @@ Partial Public Class frmMain
                 Dim sHashtable As New Hashtable
                 Dim oReadStream As New FileStream(sTempLocation & "eztester.ezq", FileMode.Open)
                 Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
-                ' The binder limits which types the table may contain. Any other type throws out
-                ' of Deserialize.
+                ' The binder limits which types the table may contain. Any other type makes
+                ' Deserialize throw, and a table that can't be read is left empty, so the package
+                ' is then taken as invalid below.
                 formatter.Binder = New QuizPackageBinder()
-                sHashtable = formatter.Deserialize(oReadStream)
-                oReadStream.Close()
+                Try
+                    sHashtable = formatter.Deserialize(oReadStream)
+                Catch ex As Exception
+                Finally
+                    oReadStream.Close()
+                End Try
 
                 arCorrectAnswers = sHashtable.Item("aCorrectAnswers")
                 arQuestions = sHashtable.Item("aQuestions")
@@ -242,9 +247,9 @@ Partial Public Class frmMain
         '// If the program is trying to load a pre-version 1.0.0.0 package, won't have the internal db
         If bIsZipped = True Then
 
-            ' A zipped package without its eztester.ezq table is rejected even when the text
-            ' checks passed.
-            If Not File.Exists(sTempLocation & "eztester.ezq") Then
+            ' A zipped package without a readable eztester.ezq table is rejected even when the
+            ' text checks passed.
+            If Not File.Exists(sTempLocation & "eztester.ezq") Or arQuestions Is Nothing Then
                 bIsValid = False
             End If
 
@@ -300,14 +305,14 @@ Partial Public Class frmMain
 
             Try
 
-                ' Dots are stripped and the digits are compared as one number. "1.0.1" becomes 101
-                ' and is compared with the current version handled the same way.
+                ' Without the dots the version must be a number. It is compared part by part with
+                ' the current version, so "1.1" is newer than "1.0.3" and "1.0.10" newer than "1.0.9".
                 Dim sVersion As String = Replace(sQuizPackageVersion, ".", "")
 
                 If IsNumeric(sVersion) Then
 
                     ' Answering Yes to any of these version prompts continues loading as normal.
-                    If CDbl(sVersion) > Val(Replace(sPackageCurrentVersion, ".", "")) Then
+                    If New Version(sQuizPackageVersion) > New Version(CStr(sPackageCurrentVersion)) Then
 
                         ShowStatus("", False, True, True, False)
                         If MsgBox("FenreRel may have trouble opening this Quiz Package since the version is newer than the expected " & sPackageCurrentVersion & "." & vbNewLine & vbNewLine & _
@@ -458,8 +463,10 @@ Partial Public Class frmMain
                             ' earlier attempt. When the key doesn't exist, OpenSubKey returns
                             ' Nothing, the exception is swallowed below and loading continues.
                             oRegistry = Registry.CurrentUser.OpenSubKey("SOFTWARE\VB and VBA Program Settings\Jordan Sample\FenreRel\Results\" & sGUID, False)
+                            Dim iEarlierAttempts As Integer = oRegistry.ValueCount
+                            oRegistry.Close()
 
-                            If oRegistry.ValueCount >= Val(sAttemptLimit) Then
+                            If iEarlierAttempts >= Val(sAttemptLimit) Then
 
                                 ShowStatus("", False, True, True, False)
                                 ' A limit of 1 reads "1 time" and larger limits read "times".
@@ -543,9 +550,7 @@ PasswordAgain:
                     ' package.
                     iAttempts = iAttempts + 1
 
-                    Dim sNewAttempt As String = ("jagmKrjWf/19zW/m7pc5yQ==")
-
-                    If Not sCurrentAttemptPassword = Encoder(sCurrentPassword, True, 0, True, True, False) And Not GenerateHash(Encoder(sCurrentAttemptPassword, False, 0, True, True, False)) = sNewAttempt Then
+                    If Not sCurrentAttemptPassword = Encoder(sCurrentPassword, True, 0, True, True, False) Then
 
                         If iAttempts < 3 Then
                             GoTo PasswordAgain
