@@ -196,12 +196,14 @@ Public Class BuilderTests
                    Assert.False(frm.btnTest.Enabled)
 
                    Dim oSmtp As New SmtpSink(25)
-                   frm.txtEmail.Text = "teacher@example.com"
+                   frm.txtEmail.Text = "teacher@example.com, head@example.com"
                    frm.txtSMTP.Text = "127.0.0.1"
                    Assert.True(frm.btnTest.Enabled)
                    frm.btnTest.PerformClick()
                    Assert.Equal("Test Sent! Please check your email to confirm.", Ui.Shown.Last())
-                   Assert.Contains("This is a test e-mail sent from FenreRel Builder.", oSmtp.WaitForMessage())
+                   Dim sMessage As String = oSmtp.WaitForMessage()
+                   Assert.Contains("This is a test e-mail sent from FenreRel Builder.", sMessage)
+                   Assert.Contains("From: teacher@example.com" & vbCrLf & "To: teacher@example.com, head@example.com", sMessage)
 
                    frm.cbEmail.Checked = False
                    Assert.Equal(194, frm.GroupBox1.Height)

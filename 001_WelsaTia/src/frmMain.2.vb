@@ -209,6 +209,8 @@ Partial Public Class frmMain
             If bEmailResults And Len(sEmailResultsTo) > 0 And InStr(sEmailResultsTo, "@") > 0 And InStr(sEmailResultsTo, ".") > 0 Then
 
                 sEmailResultsTo = Trim(Replace(Trim(Replace(Trim(sEmailResultsTo), ",", ";")), " ", ";"))
+                ' The sender is split the same way, so "a@x.com, b@y.com" is a list there too.
+                sEmailResultsFrom = Trim(Replace(Trim(Replace(Trim(sEmailResultsFrom), ",", ";")), " ", ";"))
 
                 myMessage = New System.Net.Mail.MailMessage()
 
@@ -224,6 +226,8 @@ Partial Public Class frmMain
                     If InStr(sEmailResultsTo, ";") Then
                         Dim i As Integer = 0
                         For Each a As String In Split(sEmailResultsTo, ";")
+                            ' ", " leaves an empty entry between two addresses.
+                            If Trim(a) = "" Then Continue For
                             If i = 0 And InStr(sEmailResultsFrom, ";") > 0 Then
                                 .From = New System.Net.Mail.MailAddress(Trim(a))
                             End If

@@ -128,8 +128,9 @@ Partial Public Class frmMain
             ' left to MailAddress and the server.
             If bEmailResults = True And Len(sEmailResultsTo) > 0 And InStr(sEmailResultsTo, "@") > 0 And InStr(sEmailResultsTo, ".") > 0 Then
 
-                ' Commas are turned into semicolons so either separator splits the list below.
+                ' Commas are turned into semicolons so either separator splits the lists below.
                 sEmailResultsTo = Replace(sEmailResultsTo, ",", ";")
+                sEmailResultsFrom = Replace(sEmailResultsFrom, ",", ";")
 
 
                 msg = New MailMessage()
