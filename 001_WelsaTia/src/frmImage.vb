@@ -98,10 +98,10 @@ Public Class frmImage
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        frmMain.Button1_Click(sender, e)
+        frmMain.AddImage_Click(sender, e)
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        frmMain.Button2_Click(sender, e)
+        frmMain.ClearImage_Click(sender, e)
     End Sub
 End Class

@@ -91,15 +91,15 @@ Public Class frmImage2
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' Unregistered copies get the registration prompt for a second image;
-        ' frmMain.Button6_Click is called afterwards either way.
+        ' frmMain.AddImage2_Click is called afterwards either way.
         If bRegistered = False Then
             frmMain.PleaseRegister(vbTab & "- Adding more than 1 image per question", True, "images")
         End If
-        frmMain.Button6_Click(sender, e)
+        frmMain.AddImage2_Click(sender, e)
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        ' Clearing the second image is handled by frmMain.Button5_Click.
-        frmMain.Button5_Click(sender, e)
+        ' Clearing the second image is handled by frmMain.ClearImage2_Click.
+        frmMain.ClearImage2_Click(sender, e)
     End Sub
 End Class

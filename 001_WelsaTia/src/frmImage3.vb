@@ -112,10 +112,10 @@ Public Class frmImage3
         If Not bRegistered Then
             My.Forms.frmMain.PleaseRegister(vbTab & "- Adding more than 1 image per question", True, "images")
         End If
-        My.Forms.frmMain.Button8_Click(sender, e)
+        My.Forms.frmMain.AddImage3_Click(sender, e)
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        My.Forms.frmMain.Button7_Click(sender, e)
+        My.Forms.frmMain.ClearImage3_Click(sender, e)
     End Sub
 End Class

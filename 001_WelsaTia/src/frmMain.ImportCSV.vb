@@ -28,14 +28,14 @@ Partial Public Class frmMain
                 End If
                 If open3.InitialDirectory = "" Then
                     Dim MyDocs
-                    MyDocs = Environment.GetFolderPath(Environment.SpecialFolder.Personal).ToString & "\"
+                    MyDocs = Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "\"
                     If Mid$(MyDocs, Len(MyDocs), 1) <> "\" Then
                         MyDocs = MyDocs & "\"
                     End If
                     If Directory.Exists(MyDocs & "My Quizzes") Then
                         open3.InitialDirectory = MyDocs & "My Quizzes"
                     Else
-                        open3.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Personal).ToString
+                        open3.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
                     End If
 
                 End If

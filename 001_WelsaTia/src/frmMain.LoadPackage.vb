@@ -39,7 +39,7 @@ Partial Public Class frmMain
         Dim sPWFromPackage As String
         Dim sUpdateMessage As String
         Dim sTempZipPassword As String
-        Dim sTemporaryPath As Object
+        Dim sTemporaryPath As String
 
         'Read in the Question File
         sQuestionFileReader = New StreamReader(sFileName)
@@ -70,7 +70,7 @@ Partial Public Class frmMain
                         sPWTmp = InputBox("This FenreRel Quiz Package is password protected." & vbCrLf & vbCrLf & IIf(iPWAttempts = 0, "Please enter the password below to continue", "Invalid Password! Please try again."), "Please enter your password", sPWTmp)
                         If sPWTmp = "" Then
                             Try
-                                If InStr(LCase(sTemporaryPath), LCase(Path.GetTempPath().ToString())) > 0 Then
+                                If InStr(LCase(sTemporaryPath), LCase(Path.GetTempPath())) > 0 Then
                                     Directory.Delete(sTemporaryPath, True)
                                 End If
                             Catch ex As Exception
@@ -89,7 +89,7 @@ Partial Public Class frmMain
                                 If (iPWAttempts >= 3) Then
                                     MsgBox("Too many invalid password attempts! The selected Quiz Package will not be opened.", MsgBoxStyle.Exclamation, "Invalid Password!")
                                     Try
-                                        If InStr(LCase(sTemporaryPath), LCase(Path.GetTempPath().ToString())) > 0 Then
+                                        If InStr(LCase(sTemporaryPath), LCase(Path.GetTempPath())) > 0 Then
                                             Directory.Delete(sTemporaryPath, True)
                                         End If
                                     Catch ex As Exception
@@ -295,10 +295,10 @@ Partial Public Class frmMain
             ShowStatus("", False, True, True)
             MsgBox("The FenreRel Quiz Package File You Selected Is Invalid!", MsgBoxStyle.Critical, "FenreRel Builder - Invalid File Selected!")
             Try
-                If InStr(LCase(sTempFileName), LCase(Path.GetTempPath().ToString())) > 0 Then
+                If InStr(LCase(sTempFileName), LCase(Path.GetTempPath())) > 0 Then
                     File.Delete(sTempFileName)
                 End If
-                If InStr(LCase(sTemporaryPath), LCase(Path.GetTempPath().ToString())) > 0 Then
+                If InStr(LCase(sTemporaryPath), LCase(Path.GetTempPath())) > 0 Then
                     Directory.Delete(sTemporaryPath, True)
                 End If
             Catch ex As Exception
@@ -329,7 +329,7 @@ Partial Public Class frmMain
                     Dim tmpVersionCheck As String
                     tmpVersionCheck = Replace(Trim(objReader.GetString("ezqt", "version", "")), ".", "")
                     If IsNumeric(tmpVersionCheck) = True Then
-                        If New Version(Trim(objReader.GetString("ezqt", "version", ""))) <= New Version(CStr(sPackageCurrentVersion)) Then
+                        If New Version(Trim(objReader.GetString("ezqt", "version", ""))) <= New Version(sPackageCurrentVersion) Then
                             'OK
                         Else
                             ShowStatus("", False, True, True)
@@ -657,8 +657,7 @@ Partial Public Class frmMain
             End Try
 
             'Update Menu
-            Dim bIsMenuEnabled As Boolean
-            bIsMenuEnabled = UpdateMenus()
+            UpdateMenus()
 
             'Set Variables
             bLoadingQuestions = False

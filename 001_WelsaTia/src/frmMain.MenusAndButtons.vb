@@ -1,6 +1,6 @@
 Imports System.IO
 Imports System.Drawing
-Partial Public Class frmMain 'Re-open original class with just the methods added from this file.
+Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
     Private Sub txtSMTP_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
@@ -227,7 +227,7 @@ Partial Public Class frmMain 'Re-open original class with just the methods added
         End Try
         ' This runs outside the Try, so the menus are synced even after a failed check or an
         ' exception.
-        Dim bResult As Boolean = UpdateMenus()
+        UpdateMenus()
     End Sub 'Save current question and Go To Last Question in Quiz
 
     Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.Click
@@ -371,17 +371,17 @@ Partial Public Class frmMain 'Re-open original class with just the methods added
 
     Private Sub FileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles FileToolStripMenuItem.Click
-        Dim bResult As Boolean = UpdateMenus()
+        UpdateMenus()
     End Sub 'Update Menus
 
     Private Sub ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles ToolStripMenuItem1.Click
-        Dim bResult As Boolean = UpdateMenus()
+        UpdateMenus()
     End Sub 'Update Menus
 
     Private Sub ViewToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles ViewToolStripMenuItem.Click
-        Dim bResult As Boolean = UpdateMenus()
+        UpdateMenus()
     End Sub 'Update Menus
 
     Private Sub txtUser_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
@@ -598,7 +598,7 @@ Partial Public Class frmMain 'Re-open original class with just the methods added
             bIsChanged = False
             ToggleSaveStatus(bIsChanged)
         End If
-        Dim bResult As Boolean = UpdateMenus()
+        UpdateMenus()
     End Sub 'Store current question and Go To Previous Question in Quiz
 
     ' The checks Next makes before storing a question: returns the correct answer (1 to 6), or 0
@@ -627,9 +627,9 @@ Partial Public Class frmMain 'Re-open original class with just the methods added
     End Function
 
     ' Add Image
-    Public Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Public Sub AddImage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
-            If open1.InitialDirectory = "" Then open1.InitialDirectory = Environment.GetFolderPath(System.Environment.SpecialFolder.MyPictures).ToString
+            If open1.InitialDirectory = "" Then open1.InitialDirectory = Environment.GetFolderPath(System.Environment.SpecialFolder.MyPictures)
         Catch ex As Exception
         End Try
         open1.Filter = "Images (*.gif;*.jpg;*.jpeg;*.png;*.ico;*.bmp;*.dib)|*.gif;*.jpg;*.jpeg;*.png;*.ico;*.bmp;*.dib|All Files (*.*)|*.*"

@@ -16,14 +16,14 @@ Partial Public Class frmMain
         Dim liveUpdate As Boolean
         Dim i
         Dim iGood As Integer
-        Dim iAnswerRequired As Boolean
+        Dim bAnswerRequired As Boolean
 
         ' Both flags are captured on entry. The jump flag is cleared during the store, and the
         ' changed flag decides at the end whether the form is marked unchanged again after the
         ' next entry is loaded.
         liveUpdate = bIsChanged
-        Dim ixfer As Boolean
-        ixfer = bQuestionJumpButton
+        Dim bJumpOnEntry As Boolean
+        bJumpOnEntry = bQuestionJumpButton
 
         ' Past this check iCurrentQuestion is at most 2999, so the store index reaches 3000 and
         ' the load index below reaches 3001. The arrays need at least that upper bound. This check
@@ -81,18 +81,18 @@ Partial Public Class frmMain
                 End If
 
             ElseIf ((Trim(answer1.Text) <> "" Or Trim(answer2.Text) <> "" Or Trim(answer3.Text) <> "" Or Trim(answer4.Text) <> "" Or Trim(answer5.Text) <> "" Or Trim(answer6.Text) <> "") And Trim(txtQuestion.Text) <> "") Then
-                iAnswerRequired = False
-                If iGood = 0 Then iAnswerRequired = True
+                bAnswerRequired = False
+                If iGood = 0 Then bAnswerRequired = True
                 ' Rejects a marked answer whose text is blank, for example correct4 checked with
                 ' answer4 empty.
-                If iGood = 1 And Trim(answer1.Text) = "" Then iAnswerRequired = True
-                If iGood = 2 And Trim(answer2.Text) = "" Then iAnswerRequired = True
-                If iGood = 3 And Trim(answer3.Text) = "" Then iAnswerRequired = True
-                If iGood = 4 And Trim(answer4.Text) = "" Then iAnswerRequired = True
-                If iGood = 5 And Trim(answer5.Text) = "" Then iAnswerRequired = True
-                If iGood = 6 And Trim(answer6.Text) = "" Then iAnswerRequired = True
+                If iGood = 1 And Trim(answer1.Text) = "" Then bAnswerRequired = True
+                If iGood = 2 And Trim(answer2.Text) = "" Then bAnswerRequired = True
+                If iGood = 3 And Trim(answer3.Text) = "" Then bAnswerRequired = True
+                If iGood = 4 And Trim(answer4.Text) = "" Then bAnswerRequired = True
+                If iGood = 5 And Trim(answer5.Text) = "" Then bAnswerRequired = True
+                If iGood = 6 And Trim(answer6.Text) = "" Then bAnswerRequired = True
 
-                If iAnswerRequired = True Then
+                If bAnswerRequired = True Then
                     If Not bIsSaving Then
                         sLastError = "You must select a valid correct answer first!"
                         MsgBox(sLastError, MsgBoxStyle.Exclamation, "Invalid option")
@@ -296,7 +296,7 @@ Partial Public Class frmMain
                         ToggleSaveStatus(bIsChanged)
                     End If
 
-                    Dim actionStatus As Boolean = UpdateMenus()
+                    UpdateMenus()
 
                     ' At 3000 the shown slot would be 3001, beyond the limit, so the form steps
                     ' straight back.
@@ -304,7 +304,7 @@ Partial Public Class frmMain
 
                     ' Uses the jump flag as it was on entry, since the flag itself has been
                     ' cleared by now.
-                    If bIsSaving And Not ixfer Then btnLast_Click(sender, e)
+                    If bIsSaving And Not bJumpOnEntry Then btnLast_Click(sender, e)
                 End If
             End If
         End If

@@ -43,7 +43,7 @@ Partial Public Class frmMain
             ' The start folder is chosen only once. Later opens keep the folder of the last pick,
             ' and any error leaves the dialog's own default.
             If open2.InitialDirectory = "" Then
-                Dim path = Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments).ToString & "\"
+                Dim path = Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments) & "\"
                 Dim sLastChar As String = Mid(path, Len(path), 1)
                 If sLastChar <> "\" Then
                     path = path & "\"
@@ -52,7 +52,7 @@ Partial Public Class frmMain
                 If IO.Directory.Exists(path & "My Quizzes") Then
                     open2.InitialDirectory = path & "My Quizzes"
                 Else
-                    open2.InitialDirectory = Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments).ToString
+                    open2.InitialDirectory = Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments)
                 End If
             End If
         Catch ex As Exception
@@ -151,7 +151,7 @@ Partial Public Class frmMain
     ''' Clearing image 2 always clears image 3 too, because image 3 can only be added while image 2
     ''' is set.
     ''' </summary>
-    Public Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Public Sub ClearImage2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim sAdd As String = ""
         If txtImage2.Text = "" Then Exit Sub
         If txtImage3.Text <> "" Then sAdd = "This will also clear Image 3." & vbCrLf
@@ -180,7 +180,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Image 3 is cleared on its own, since nothing depends on it.
     ''' </summary>
-    Public Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Public Sub ClearImage3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If txtImage3.Text = "" Then Exit Sub
         If MsgBox("Are you sure you want to clear this image?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, "Are you sure?") = MsgBoxResult.Yes Then
             txtImage3.Text = ""
@@ -199,13 +199,13 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Image 2 requires image 1. Images are filled in order, 1 to 3.
     ''' </summary>
-    Public Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Public Sub AddImage2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If txtImage.Text = "" Then MsgBox("You cannot add image 2 without first adding image 1!", MsgBoxStyle.Exclamation, "Invalid Option") : Exit Sub
         Try
             ' The Pictures folder is used only until a picture has been chosen. After that the
             ' last image folder is reused.
             If open1.InitialDirectory = "" Then
-                open1.InitialDirectory = Environment.GetFolderPath(System.Environment.SpecialFolder.MyPictures).ToString
+                open1.InitialDirectory = Environment.GetFolderPath(System.Environment.SpecialFolder.MyPictures)
             End If
         Catch ex As Exception
 
@@ -234,12 +234,12 @@ Partial Public Class frmMain
     End Sub
 #End Region
 #Region "Add Image3"
-    Public Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Public Sub AddImage3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' Both image 1 and image 2 must be set; either one empty blocks the add.
         If txtImage.Text = "" Or txtImage2.Text = "" Then MsgBox("You cannot add image 3 without first adding image 1 and/or 2!", MsgBoxStyle.Exclamation, "Invalid Option") : Exit Sub
         Try
             If open1.InitialDirectory = "" Then
-                open1.InitialDirectory = Environment.GetFolderPath(System.Environment.SpecialFolder.MyPictures).ToString
+                open1.InitialDirectory = Environment.GetFolderPath(System.Environment.SpecialFolder.MyPictures)
             End If
         Catch ex As Exception
 

@@ -95,7 +95,7 @@ Partial Public Class frmMain
             btnFirst.Enabled = False
         End If
 
-        Dim sUpdateMenus As Boolean = UpdateMenus()
+        UpdateMenus()
 
     End Sub
 
@@ -287,8 +287,8 @@ Partial Public Class frmMain
             Dim sHeight As String = Me.Height.ToString
             Dim sScreen As String = "0"
             Dim sWindowState As String = "0"
-            Dim sIsMinimized As Boolean = IIf(WindowState = FormWindowState.Minimized, True, False)
-            Dim sIsMaximized As Boolean = IIf(WindowState = FormWindowState.Maximized, True, False)
+            Dim bIsMinimized As Boolean = (WindowState = FormWindowState.Minimized)
+            Dim bIsMaximized As Boolean = (WindowState = FormWindowState.Maximized)
 
             ' A minimized or maximized form does not report its restored bounds, so it is set back
             ' to Normal and the bounds are read again. This changes the window's state, which is
@@ -314,7 +314,7 @@ Partial Public Class frmMain
                 sY = Screen.AllScreens(sScreens).WorkingArea.Height
             Next sScreens
 
-            Dim sUseActual As Boolean = True
+            Dim bUseActual As Boolean = True
 
             ' A window lying wholly off the left or top edge, or starting past the right or bottom
             ' edge, is not saved, so the earlier setting stays. For example, Left -900 with Width
@@ -322,30 +322,30 @@ Partial Public Class frmMain
             If WindowState = 0 Then
                 If CDbl(sLeft) < 0 Then
                     If CDbl(sWidth) <= Math.Abs(Val(sLeft)) Then
-                        sUseActual = False
+                        bUseActual = False
                     End If
                 End If
 
                 If CDbl([sTop]) < 0 Then
                     If CDbl(sHeight) <= Math.Abs(Val([sTop])) Then
-                        sUseActual = False
+                        bUseActual = False
                     End If
                 End If
 
                 If CDbl(sLeft) > sX Then
-                    sUseActual = False
+                    bUseActual = False
                 End If
 
 
                 If CDbl([sTop]) > sY Then
-                    sUseActual = False
+                    bUseActual = False
                 End If
             End If
-            If sIsMinimized = True Then : sWindowState = "1" : End If
+            If bIsMinimized = True Then : sWindowState = "1" : End If
 
-            If sIsMaximized = True Then : sWindowState = "2" : End If
+            If bIsMaximized = True Then : sWindowState = "2" : End If
 
-            If sUseActual = True Then
+            If bUseActual = True Then
 
                 If CDbl(sWidth) < MinimumSize.Width Then
                     sWidth = CStr(MinimumSize.Width)
@@ -453,33 +453,33 @@ Partial Public Class frmMain
                         sY(sScreens) = Screen.AllScreens(sScreens).WorkingArea.Height
                     Next sScreens
 
-                    Dim sUseActual As Boolean = True
+                    Dim bUseActual As Boolean = True
 
                     If WindowState = 0 Then
                         If CDbl(_sLeft) < 0 Then
                             If CDbl(_sWidth) <= Math.Abs(Val(_sLeft)) Then
-                                sUseActual = False
+                                bUseActual = False
                             End If
                         End If
                         If CDbl(_sTop) < 0 Then
                             If CDbl(_sHeight) <= Math.Abs(Val(_sTop)) Then
-                                sUseActual = False
+                                bUseActual = False
                             End If
                         End If
 
                         If CDbl(_sLeft) > sX Then
-                            sUseActual = False
+                            bUseActual = False
                         End If
 
                         ' If the saved screen index no longer exists, indexing sY or AllScreens
                         ' throws, and the Catch restores the original bounds.
                         If CDbl(_sTop) > sY(CInt(_sScreen)) Then
-                            sUseActual = False
+                            bUseActual = False
                         End If
                     End If
 
                     Try
-                        If sUseActual = True Then
+                        If bUseActual = True Then
                             If Screen.AllScreens(CInt(_sScreen)).WorkingArea.Width <> 0 Then
                                 If CDbl(_sWidth) < MinimumSize.Width Then
                                     _sWidth = CStr(MinimumSize.Width)

@@ -187,7 +187,7 @@ Partial Public Class frmMain
             btnDelete.Enabled = True
         End If
 
-        Dim bTemp As Boolean = UpdateMenus()
+        UpdateMenus()
 
         ' A removal always marks the quiz as changed, even when an exception was swallowed above.
         bIsChanged = True
@@ -507,7 +507,7 @@ Partial Public Class frmMain
             End Try
         End If
 
-        Dim bTemp As Boolean = UpdateMenus()
+        UpdateMenus()
 
         ' Both names are cleared whether or not the deletes succeeded.
         sTempFileName = ""

@@ -283,14 +283,14 @@ Partial Public Class frmMain
             End If
             If save2.InitialDirectory = "" Then
                 Dim sMyQuizzesPath
-                sMyQuizzesPath = Environment.GetFolderPath(Environment.SpecialFolder.Personal).ToString & "\"
+                sMyQuizzesPath = Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "\"
                 If Mid(sMyQuizzesPath, Len(sMyQuizzesPath), 1) <> "\" Then
                     sMyQuizzesPath = sMyQuizzesPath & "\"
                 End If
                 If Directory.Exists(sMyQuizzesPath & "My Quizzes") = True Then
                     save2.InitialDirectory = sMyQuizzesPath & "My Quizzes"
                 Else
-                    save2.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Personal).ToString
+                    save2.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
                 End If
             End If
         Catch ex As Exception

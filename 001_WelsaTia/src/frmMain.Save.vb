@@ -78,7 +78,7 @@ Partial Public Class frmMain
 
 
                 ' Images must be filled in order: image 2 needs image 1, and image 3 needs images
-                ' 1 and 2. Button2_Click keeps this rule by clearing all three together.
+                ' 1 and 2. ClearImage_Click keeps this rule by clearing all three together.
                 If (txtImage2.Text <> "" And txtImage.Text = "") Or (txtImage3.Text <> "" And (txtImage.Text = "" Or txtImage2.Text = "")) Then
 
                     MsgBox(IIf(sLastError <> "", sLastError & vbCrLf & vbCrLf, "") & "Please complete your unfinished question before saving!", MsgBoxStyle.Exclamation, "Cannot Save")
@@ -175,12 +175,12 @@ Partial Public Class frmMain
             ' Starts in "My Quizzes" under Documents when that folder exists, otherwise in
             ' Documents. Errors are ignored, so the dialog keeps its own default.
             If save1.InitialDirectory = "" Then
-                Dim sDir = Environment.GetFolderPath(Environment.SpecialFolder.Personal).ToString & "\"
+                Dim sDir = Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "\"
                 If Mid(sDir, Len(sDir), 1) <> "\" Then sDir &= "\"
                 If Directory.Exists(sDir & "My Quizzes") Then
                     save1.InitialDirectory = sDir & "My Quizzes"
                 Else
-                    save1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Personal).ToString
+                    save1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
                 End If
             End If
         Catch ex As Exception
@@ -291,7 +291,7 @@ Partial Public Class frmMain
     End Sub
 
     ' Clear Image
-    Public Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Public Sub ClearImage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         Dim sMultiple As String = ""
         If txtImage.Text = "" Then Exit Sub

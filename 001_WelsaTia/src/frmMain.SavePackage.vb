@@ -50,7 +50,7 @@ Partial Public Class frmMain
     Friend WithEvents chkUpload As System.Windows.Forms.CheckBox
     Friend WithEvents txtQuizDescription As System.Windows.Forms.TextBox
 
-    Dim sPackageCurrentVersion As Object = "1.0.3" 'increment this when the package structure changes
+    Dim sPackageCurrentVersion As String = "1.0.3" 'increment this when the package structure changes
 
     Private sGUID As String
     Private bShownStatus As Boolean
@@ -129,7 +129,7 @@ Partial Public Class frmMain
 
             Dim INIHandler As New IniFile(sTempPath & "eztester.eztest")
             INIHandler.WriteString("ezqt", "version", sPackageCurrentVersion)
-            INIHandler.WriteString("ezqt", "originalfilename", Path.GetFileName(sFileName).ToString)
+            INIHandler.WriteString("ezqt", "originalfilename", Path.GetFileName(sFileName))
             INIHandler.WriteString("ezqt", "date", Now.ToString)
             INIHandler.WriteString("ezqt", "author", IIf(bRegistered, sRegisteredName, ""))
             If bRegistered = True Then

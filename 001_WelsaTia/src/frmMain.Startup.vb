@@ -127,7 +127,7 @@ OnceAgain:
         ' The empty quiz is set up as New does, before any command-line package is loaded.
         ResetAll()
 
-        Dim bSmallMenus As Boolean = UpdateMenus()
+        UpdateMenus()
         Call ManageMRU("", False)
 
         'test for command to quick load file...
@@ -249,30 +249,30 @@ OnceAgain:
 
         'load smart paths into dialogs (2003)
         Try
-            Dim sLEXS As String = GetSetting("Jane Sample\FenreRel", "Settings", "LastPathImages", "")
-            Dim sLEXP As String = GetSetting("Jane Sample\FenreRel", "Settings", "LastPathProjects", "")
-            Dim sLEXIE As String = GetSetting("Jane Sample\FenreRel", "Settings", "LastPathImportExport", "")
-            Dim sLEXB As String = GetSetting("Jane Sample\FenreRel", "Settings", "LastPathBuild", "")
+            Dim sLastPathImages As String = GetSetting("Jane Sample\FenreRel", "Settings", "LastPathImages", "")
+            Dim sLastPathProjects As String = GetSetting("Jane Sample\FenreRel", "Settings", "LastPathProjects", "")
+            Dim sLastPathImportExport As String = GetSetting("Jane Sample\FenreRel", "Settings", "LastPathImportExport", "")
+            Dim sLastPathBuild As String = GetSetting("Jane Sample\FenreRel", "Settings", "LastPathBuild", "")
 
             ' A remembered folder is applied only if it still exists, so a deleted folder leaves
             ' the dialog default in place.
-            If Not sLEXS = "" Then
-                If Directory.Exists(sLEXS) Then open1.InitialDirectory = sLEXS
+            If Not sLastPathImages = "" Then
+                If Directory.Exists(sLastPathImages) Then open1.InitialDirectory = sLastPathImages
             End If
-            If Not sLEXP = "" Then
-                If Directory.Exists(sLEXP) Then
-                    open2.InitialDirectory = sLEXP
+            If Not sLastPathProjects = "" Then
+                If Directory.Exists(sLastPathProjects) Then
+                    open2.InitialDirectory = sLastPathProjects
                     ' The project folder serves both opening and saving projects.
-                    save1.InitialDirectory = sLEXP
+                    save1.InitialDirectory = sLastPathProjects
                 End If
             End If
-            If Not sLEXB = "" Then
-                If Directory.Exists(sLEXB) Then save3.InitialDirectory = sLEXB
+            If Not sLastPathBuild = "" Then
+                If Directory.Exists(sLastPathBuild) Then save3.InitialDirectory = sLastPathBuild
             End If
-            If Not sLEXIE = "" Then
+            If Not sLastPathImportExport = "" Then
                 ' The import/export folder serves both save2 and open3.
-                If Directory.Exists(sLEXIE) Then save2.InitialDirectory = sLEXIE
-                If Directory.Exists(sLEXIE) Then open3.InitialDirectory = sLEXIE
+                If Directory.Exists(sLastPathImportExport) Then save2.InitialDirectory = sLastPathImportExport
+                If Directory.Exists(sLastPathImportExport) Then open3.InitialDirectory = sLastPathImportExport
             End If
         Catch ex As Exception
         End Try
