@@ -4,9 +4,6 @@ Imports System.Text
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-#Region "RAS Question"
-
-#End Region
     Sub answerSelected()
 
         ' This only ever enables the button. With no answer checked it stays in whatever state it

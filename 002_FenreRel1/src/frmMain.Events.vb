@@ -1,4 +1,3 @@
-Imports FenreRel1.clsScoring
 Imports System.IO
 Imports System.IO.Path
 Imports ICSharpCode.SharpZipLib.Zip
@@ -165,7 +164,7 @@ Partial Public Class frmMain
             Try
                 ' Defaults to Documents. The last package folder replaces it below, but only if
                 ' that folder still exists.
-                open1.InitialDirectory = System.Environment.GetFolderPath(Environment.SpecialFolder.Personal).ToString()
+                open1.InitialDirectory = System.Environment.GetFolderPath(Environment.SpecialFolder.Personal)
             Catch ex As Exception
 
             End Try
@@ -485,10 +484,10 @@ Partial Public Class frmMain
 
         If iTimeLimit > 0 Then
             ' The value is split as whole seconds. For example, 905 gives "15m 05s".
-            Dim test As Object = Format(Int(iTimeLimitMS / 60), "0#") & "m " & Format(iTimeLimitMS Mod 60, "0#") & "s"
-            ToolStripStatusLabel1.Text = " Time Remaining: " & test
+            Dim sTimeLeft As String = Format(Int(iTimeLimitMS / 60), "0#") & "m " & Format(iTimeLimitMS Mod 60, "0#") & "s"
+            ToolStripStatusLabel1.Text = " Time Remaining: " & sTimeLeft
             ToolStripStatusLabel1.ForeColor = Color.DarkRed
-            Me.Text = "FenreRel - " & test & " Remaining - " & lblTitle2.Text
+            Me.Text = "FenreRel - " & sTimeLeft & " Remaining - " & lblTitle2.Text
             ' The timer starts only when a limit is set.
             tmrTimeLimit.Enabled = True
         End If
@@ -569,9 +568,9 @@ Partial Public Class frmMain
         ' Counts down one second a tick, shown as btnBegin_Click shows it. At zero the choice on
         ' screen is kept, as Next keeps it, and the quiz ends.
         iTimeLimitMS -= 1
-        Dim test As Object = Format(Int(iTimeLimitMS / 60), "0#") & "m " & Format(iTimeLimitMS Mod 60, "0#") & "s"
-        ToolStripStatusLabel1.Text = " Time Remaining: " & test
-        Me.Text = "FenreRel - " & test & " Remaining - " & lblTitle2.Text
+        Dim sTimeLeft As String = Format(Int(iTimeLimitMS / 60), "0#") & "m " & Format(iTimeLimitMS Mod 60, "0#") & "s"
+        ToolStripStatusLabel1.Text = " Time Remaining: " & sTimeLeft
+        Me.Text = "FenreRel - " & sTimeLeft & " Remaining - " & lblTitle2.Text
         If iTimeLimitMS <= 0 Then
             tmrTimeLimit.Enabled = False
             Dim aChoices() As RadioButton = {answer1, answer2, answer3, answer4, answer5, answer6}

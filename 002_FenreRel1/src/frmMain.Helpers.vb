@@ -117,12 +117,12 @@ Partial Public Class frmMain
         ' failing send is tried four times in all, and later calls get fewer retries.
         iEmailTries += 1
         Dim msg As MailMessage = Nothing
-        Dim client As Object = Nothing
+        Dim client As Net.Mail.SmtpClient = Nothing
 
         Try
 
             sUsername = System.Environment.UserName
-            Dim sComputerName As Object = System.Environment.MachineName
+            Dim sComputerName As String = System.Environment.MachineName
 
             ' This only checks that the address contains "@" and "." somewhere; anything else is
             ' left to MailAddress and the server.
@@ -176,14 +176,14 @@ Partial Public Class frmMain
                     End If
 
                     client = New Net.Mail.SmtpClient(sSMTPServer)
-                    Dim credentialsCorrect As Object
+                    Dim netCred As System.Net.NetworkCredential
 
                     ' Credentials are only set when a user name is given; otherwise the client
                     ' keeps its defaults.
                     If Len(Trim(sSMTPUser)) > 0 And Len(Trim(sSMTPUser)) > 0 Then
-                        credentialsCorrect = New System.Net.NetworkCredential(Trim(sSMTPUser), Trim(sSMTPPass))
+                        netCred = New System.Net.NetworkCredential(Trim(sSMTPUser), Trim(sSMTPPass))
                         client.UseDefaultCredentials = False
-                        client.Credentials = credentialsCorrect
+                        client.Credentials = netCred
                     End If
                 End With
 

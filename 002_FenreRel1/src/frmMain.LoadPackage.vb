@@ -39,7 +39,7 @@ Partial Public Class frmMain
         sIniFileData = strReader.ReadToEnd
         strReader.Close()
 
-        Dim sTempLocation As Object
+        Dim sTempLocation As String
 
         ' GetTempFileName creates an empty file with a unique name. Deleting it and reusing the
         ' name as a folder gives a fresh extraction directory. The trailing backslash lets later
@@ -54,7 +54,7 @@ Partial Public Class frmMain
             Dim zf As ICSharpCode.SharpZipLib.Zip.ZipFile = New ICSharpCode.SharpZipLib.Zip.ZipFile(sFileName)
             Try
                 zf.Password = Encoder(Encoder("2ZPW_PART_032ZPW_PART_0622ZPW_PART_082ZPW_PART_102ZPW_PART_112ZPW_PART_1222ZPW_PART_142ZPW_PART_172ZPW_PART_182ZPW_PART_1922ZPW_PART_242ZPW_PART_27", False, 0, True, True, False), True, 0, True, True, False)
-                Dim sExtractRoot As String = Path.GetFullPath(CStr(sTempLocation))
+                Dim sExtractRoot As String = Path.GetFullPath(sTempLocation)
                 For Each zEntry As ICSharpCode.SharpZipLib.Zip.ZipEntry In zf
                     ' Each entry name is resolved to a full path first. A name such as "..\..\x"
                     ' resolves outside the extraction root and is skipped instead of written.
@@ -223,16 +223,16 @@ Partial Public Class frmMain
             If bGoodFile = False Then
 
                 Dim sOldLines() As String = Split(sOldIniData, vbNewLine)
-                Dim sOldGoodFile As Boolean = True
+                Dim bOldGoodFile As Boolean = True
                 Dim sOldLineToCheck As String
 
                 For Each sOldLineToCheck In sOldLines
                     If InStr(sFileContent, sOldLineToCheck) = 0 Then
-                        sOldGoodFile = False
+                        bOldGoodFile = False
                     End If
                 Next
 
-                If sOldGoodFile = True Then
+                If bOldGoodFile = True Then
                     bIsValid = True
                 End If
 
@@ -265,7 +265,7 @@ Partial Public Class frmMain
             Try
                 ' The recursive delete runs only when loading moved away from the selected file
                 ' and the folder lies under the user's temp path.
-                If sFileName <> sAuthUserTemp And InStr(LCase(sTempLocation), LCase(Path.GetTempPath.ToString)) > 0 Then
+                If sFileName <> sAuthUserTemp And InStr(LCase(sTempLocation), LCase(Path.GetTempPath)) > 0 Then
                     Directory.Delete(sTempLocation, True)
                 End If
 
@@ -291,7 +291,7 @@ Partial Public Class frmMain
 
                 '// Clean out temporary files.
                 Try
-                    If InStr(LCase(sTempLocation), LCase(Path.GetTempPath.ToString)) > 0 Then
+                    If InStr(LCase(sTempLocation), LCase(Path.GetTempPath)) > 0 Then
                         Directory.Delete(sTempLocation, True)
                     End If
                 Catch ex As Exception
@@ -312,7 +312,7 @@ Partial Public Class frmMain
                 If IsNumeric(sVersion) Then
 
                     ' Answering Yes to any of these version prompts continues loading as normal.
-                    If New Version(sQuizPackageVersion) > New Version(CStr(sPackageCurrentVersion)) Then
+                    If New Version(sQuizPackageVersion) > New Version(sPackageCurrentVersion) Then
 
                         ShowStatus("", False, True, True, False)
                         If MsgBox("FenreRel may have trouble opening this Quiz Package since the version is newer than the expected " & sPackageCurrentVersion & "." & vbNewLine & vbNewLine & _
@@ -320,7 +320,7 @@ Partial Public Class frmMain
 
                             '// Clean out temporary files
                             Try
-                                If InStr(LCase(sTempLocation), LCase(Path.GetTempPath.ToString)) > 0 Then
+                                If InStr(LCase(sTempLocation), LCase(Path.GetTempPath)) > 0 Then
                                     Directory.Delete(sTempLocation, True)
                                 End If
                             Catch ex As Exception
@@ -344,7 +344,7 @@ Partial Public Class frmMain
 
                         '// Clean out temporary files.
                         Try
-                            If InStr(LCase(sTempLocation), LCase(Path.GetTempPath.ToString)) > 0 Then
+                            If InStr(LCase(sTempLocation), LCase(Path.GetTempPath)) > 0 Then
                                 Directory.Delete(sTempLocation, True)
                             End If
                         Catch ex As Exception
@@ -366,7 +366,7 @@ Partial Public Class frmMain
 
                     '// Clean out temporary files.
                     Try
-                        If InStr(LCase(sTempLocation), LCase(Path.GetTempPath.ToString)) > 0 Then
+                        If InStr(LCase(sTempLocation), LCase(Path.GetTempPath)) > 0 Then
                             Directory.Delete(sTempLocation, True)
                         End If
                     Catch exerror As Exception
@@ -390,7 +390,7 @@ Partial Public Class frmMain
             MsgBox("The FenreRel Quiz Package File You Selected Is Invalid!", MsgBoxStyle.Critical, "FenreRel - Invalid File Selected!")
             '// Clean out temporary files.
             Try
-                If InStr(LCase(sTempLocation), LCase(Path.GetTempPath.ToString)) > 0 Then
+                If InStr(LCase(sTempLocation), LCase(Path.GetTempPath)) > 0 Then
                     Directory.Delete(sTempLocation, True)
                 End If
             Catch ex As Exception
@@ -411,22 +411,22 @@ Partial Public Class frmMain
             End If
 
             Try
-                Dim sValues As String
-                Dim q1 As String
-                Dim q15() As String
+                Dim sOther As String
+                Dim sOtherValue As String
+                Dim aOtherValues() As String
 
                 ' Escaped "\\" and "\;" are swapped for placeholders before splitting on ";", then
                 ' restored. So "author=A\;B;x=1" yields author "A;B". Backslash pairs are replaced
                 ' first, so "\\;" stays a literal backslash followed by a separator.
-                sValues = oIniFile.GetString("ezqt", "other", "").Replace("\\", "~%__sl_sep__%~").Replace("\;", "~%__sc_sep__%~")
-                q15 = sValues.Split(";")
+                sOther = oIniFile.GetString("ezqt", "other", "").Replace("\\", "~%__sl_sep__%~").Replace("\;", "~%__sc_sep__%~")
+                aOtherValues = sOther.Split(";")
 
-                If q15.Length > 0 Then
+                If aOtherValues.Length > 0 Then
 
-                    For Each q1 In q15
+                    For Each sOtherValue In aOtherValues
 
-                        If q1.ToLower.StartsWith("author=") Then
-                            sAuthor = Trim(Replace(q1, "author=", "", , , CompareMethod.Text).Replace("~%__sl_sep__%~", "\").Replace("~%__sc_sep__%~", ";"))
+                        If sOtherValue.ToLower.StartsWith("author=") Then
+                            sAuthor = Trim(Replace(sOtherValue, "author=", "", , , CompareMethod.Text).Replace("~%__sl_sep__%~", "\").Replace("~%__sc_sep__%~", ";"))
                         End If
 
                     Next
@@ -523,7 +523,7 @@ PasswordAgain:
                 If sCurrentAttemptPassword = "" Then
 
                     Try
-                        If InStr(LCase(sTempLocation), LCase(Path.GetTempPath.ToString)) > 0 Then
+                        If InStr(LCase(sTempLocation), LCase(Path.GetTempPath)) > 0 Then
                             Directory.Delete(sTempLocation, True)
                         End If
                     Catch ex As Exception
@@ -535,7 +535,7 @@ PasswordAgain:
                     MsgBox("A password is required to open this Quiz Package", MsgBoxStyle.Exclamation, "FenreRel - Password Required!")
 
                     Try
-                        If InStr(LCase(sTempLocation), LCase(Path.GetTempPath.ToString)) > 0 Then
+                        If InStr(LCase(sTempLocation), LCase(Path.GetTempPath)) > 0 Then
                             Directory.Delete(sTempLocation, True)
                         End If
                     Catch ex As Exception
@@ -560,7 +560,7 @@ PasswordAgain:
                             MsgBox("Too many invalid password attempts! This Quiz Package will not be opened.", MsgBoxStyle.Exclamation, "FenreRel - Invalid Password!")
 
                             Try
-                                If InStr(LCase(sTempLocation), LCase(Path.GetTempPath.ToString)) > 0 Then
+                                If InStr(LCase(sTempLocation), LCase(Path.GetTempPath)) > 0 Then
                                     Directory.Delete(sTempLocation, True)
                                 End If
                             Catch ex As Exception

@@ -67,11 +67,11 @@ Partial Public Class frmMain
         Me.sResults = Me.sResults & "<%%__results_total__%%>" & vbCrLf
         Me.sResultsHTML = Me.sResultsHTML & "<%%__results_total__%%><br />" & vbCrLf
 
-        Dim Selection As Object = ""
-        Dim HC As Object = 0
-        Dim HCWrong As Object = 0
-        Dim QuestionGUIDS As String = ""
-        Dim CQAnswersCount As Integer = 0
+        Dim sSelection As String = ""
+        Dim iCountCorrect As Integer = 0
+        Dim iCountWrong As Integer = 0
+        Dim sQuestionResults As String = ""
+        Dim iAnswerCount As Integer = 0
         ShowStatus("Generating Results", True, True, True, False)
 
         ' The loop below reuses sResults and sResultsHTML as scratch space for each question, so
@@ -80,146 +80,146 @@ Partial Public Class frmMain
         Dim _sResults As String = Me.sResults
         Dim _sResultsHTML As String = Me.sResultsHTML
 
-        Dim qqq, qqqq, qqqqq, qqqqqq, qqqqqqq As String
-        Dim qq As Object
+        Dim sPassFail, sBarGraphHTML, sBarGraph, sScoreHTML, sScoreText As String
+        Dim iQuestion As Integer
 
         Dim arrResults As New System.Collections.ArrayList()
         Dim arrResultsHTML As New System.Collections.ArrayList()
 
-        For qq = 1 To Me.iTotalQuestions
+        For iQuestion = 1 To Me.iTotalQuestions
             Me.sResults = ""
             Me.sResultsHTML = ""
 
             ' On a randomized quiz, the parenthesised number is the question's entry in
             ' aOrderList.
-            Me.sResults = Me.sResults & "Question #" & qq & " of " & Me.iTotalQuestions & IIf(Me.bRandomizedQuiz, " (" & Me.aOrderList(qq) & ")", "") & ":" & vbCrLf & _
+            Me.sResults = Me.sResults & "Question #" & iQuestion & " of " & Me.iTotalQuestions & IIf(Me.bRandomizedQuiz, " (" & Me.aOrderList(iQuestion) & ")", "") & ":" & vbCrLf & _
                           "----------------------------------" & vbCrLf & vbCrLf
-            Me.sResults = Me.sResults & "Question: " & Me.aQuestions(qq) & vbCrLf & vbCrLf & "Answers:" & vbCrLf & vbCrLf
-            Me.sResultsHTML = Me.sResultsHTML & "<font size=""+1""><b>Question #" & qq & " of " & Me.iTotalQuestions & IIf(Me.bRandomizedQuiz, " (" & Me.aOrderList(qq) & ")", "") & ":</b></font>" & _
+            Me.sResults = Me.sResults & "Question: " & Me.aQuestions(iQuestion) & vbCrLf & vbCrLf & "Answers:" & vbCrLf & vbCrLf
+            Me.sResultsHTML = Me.sResultsHTML & "<font size=""+1""><b>Question #" & iQuestion & " of " & Me.iTotalQuestions & IIf(Me.bRandomizedQuiz, " (" & Me.aOrderList(iQuestion) & ")", "") & ":</b></font>" & _
                                                 "<br />" & vbNewLine & "<hr style=""margin: 0px; padding: 0px"" align=""left"" width=""400"">" & vbNewLine
-            Me.sResultsHTML = Me.sResultsHTML & "<b>Question:</b> " & Me.htmlentities(Me.aQuestions(qq)) & vbCrLf & "<br />&nbsp;<br /><b>Possible Answers:</b><br />&nbsp;<br />" & vbCrLf
+            Me.sResultsHTML = Me.sResultsHTML & "<b>Question:</b> " & Me.htmlentities(Me.aQuestions(iQuestion)) & vbCrLf & "<br />&nbsp;<br /><b>Possible Answers:</b><br />&nbsp;<br />" & vbCrLf
 
-            If Me.aAnswer1(qq) <> "" Then
-                Me.sResults = Me.sResults & vbTab & vbTab & IIf(Me.bAlphaList, "A.) ", "1.) ") & Me.aAnswer1(qq) & vbCrLf
+            If Me.aAnswer1(iQuestion) <> "" Then
+                Me.sResults = Me.sResults & vbTab & vbTab & IIf(Me.bAlphaList, "A.) ", "1.) ") & Me.aAnswer1(iQuestion) & vbCrLf
             End If
-            If Me.aAnswer2(qq) <> "" Then
-                Me.sResults = Me.sResults & vbTab & vbTab & IIf(Me.bAlphaList, "B.) ", "2.) ") & Me.aAnswer2(qq) & vbCrLf
+            If Me.aAnswer2(iQuestion) <> "" Then
+                Me.sResults = Me.sResults & vbTab & vbTab & IIf(Me.bAlphaList, "B.) ", "2.) ") & Me.aAnswer2(iQuestion) & vbCrLf
             End If
-            If Me.aAnswer3(qq) <> "" Then
-                Me.sResults = Me.sResults & vbTab & vbTab & IIf(Me.bAlphaList, "C.) ", "3.) ") & Me.aAnswer3(qq) & vbCrLf
+            If Me.aAnswer3(iQuestion) <> "" Then
+                Me.sResults = Me.sResults & vbTab & vbTab & IIf(Me.bAlphaList, "C.) ", "3.) ") & Me.aAnswer3(iQuestion) & vbCrLf
             End If
-            If Me.aAnswer4(qq) <> "" Then
-                Me.sResults = Me.sResults & vbTab & vbTab & IIf(Me.bAlphaList, "D.) ", "4.) ") & Me.aAnswer4(qq) & vbCrLf
+            If Me.aAnswer4(iQuestion) <> "" Then
+                Me.sResults = Me.sResults & vbTab & vbTab & IIf(Me.bAlphaList, "D.) ", "4.) ") & Me.aAnswer4(iQuestion) & vbCrLf
             End If
-            If Me.aAnswer5(qq) <> "" Then
-                Me.sResults = Me.sResults & vbTab & vbTab & IIf(Me.bAlphaList, "E.) ", "5.) ") & Me.aAnswer5(qq) & vbCrLf
+            If Me.aAnswer5(iQuestion) <> "" Then
+                Me.sResults = Me.sResults & vbTab & vbTab & IIf(Me.bAlphaList, "E.) ", "5.) ") & Me.aAnswer5(iQuestion) & vbCrLf
             End If
-            If Me.aAnswer6(qq) <> "" Then
-                Me.sResults = Me.sResults & vbTab & vbTab & IIf(Me.bAlphaList, "F.) ", "6.) ") & Me.aAnswer6(qq) & vbCrLf
+            If Me.aAnswer6(iQuestion) <> "" Then
+                Me.sResults = Me.sResults & vbTab & vbTab & IIf(Me.bAlphaList, "F.) ", "6.) ") & Me.aAnswer6(iQuestion) & vbCrLf
             End If
 
             Me.sResultsHTML = Me.sResultsHTML & "<blockquote>" & vbCrLf
-            If Me.aAnswer1(qq) <> "" Then
+            If Me.aAnswer1(iQuestion) <> "" Then
                 ' Only the correct answer is bolded in the HTML list. The plain-text list above
                 ' gives no sign of which answer is correct.
-                Me.sResultsHTML = Me.sResultsHTML & vbTab & vbTab & IIf(Me.aCorrectAnswers(qq) = 1, "<b>", "") & IIf(Me.bAlphaList, "A.) ", "1.) ") & Me.htmlentities(Me.aAnswer1(qq)) & "<br />" & vbCrLf & IIf(Me.aCorrectAnswers(qq) = 1, "</b>", "")
+                Me.sResultsHTML = Me.sResultsHTML & vbTab & vbTab & IIf(Me.aCorrectAnswers(iQuestion) = 1, "<b>", "") & IIf(Me.bAlphaList, "A.) ", "1.) ") & Me.htmlentities(Me.aAnswer1(iQuestion)) & "<br />" & vbCrLf & IIf(Me.aCorrectAnswers(iQuestion) = 1, "</b>", "")
             End If
-            If Me.aAnswer2(qq) <> "" Then
-                Me.sResultsHTML = Me.sResultsHTML & vbTab & vbTab & IIf(Me.aCorrectAnswers(qq) = 2, "<b>", "") & IIf(Me.bAlphaList, "B.) ", "2.) ") & Me.htmlentities(Me.aAnswer2(qq)) & "<br />" & vbCrLf & IIf(Me.aCorrectAnswers(qq) = 2, "</b>", "")
+            If Me.aAnswer2(iQuestion) <> "" Then
+                Me.sResultsHTML = Me.sResultsHTML & vbTab & vbTab & IIf(Me.aCorrectAnswers(iQuestion) = 2, "<b>", "") & IIf(Me.bAlphaList, "B.) ", "2.) ") & Me.htmlentities(Me.aAnswer2(iQuestion)) & "<br />" & vbCrLf & IIf(Me.aCorrectAnswers(iQuestion) = 2, "</b>", "")
             End If
-            If Me.aAnswer3(qq) <> "" Then
-                Me.sResultsHTML = Me.sResultsHTML & vbTab & vbTab & IIf(Me.aCorrectAnswers(qq) = 3, "<b>", "") & IIf(Me.bAlphaList, "C.) ", "3.) ") & Me.htmlentities(Me.aAnswer3(qq)) & "<br />" & vbCrLf & IIf(Me.aCorrectAnswers(qq) = 3, "</b>", "")
+            If Me.aAnswer3(iQuestion) <> "" Then
+                Me.sResultsHTML = Me.sResultsHTML & vbTab & vbTab & IIf(Me.aCorrectAnswers(iQuestion) = 3, "<b>", "") & IIf(Me.bAlphaList, "C.) ", "3.) ") & Me.htmlentities(Me.aAnswer3(iQuestion)) & "<br />" & vbCrLf & IIf(Me.aCorrectAnswers(iQuestion) = 3, "</b>", "")
             End If
-            If Me.aAnswer4(qq) <> "" Then
-                Me.sResultsHTML = Me.sResultsHTML & vbTab & vbTab & IIf(Me.aCorrectAnswers(qq) = 4, "<b>", "") & IIf(Me.bAlphaList, "D.) ", "4.) ") & Me.htmlentities(Me.aAnswer4(qq)) & "<br />" & vbCrLf & IIf(Me.aCorrectAnswers(qq) = 4, "</b>", "")
+            If Me.aAnswer4(iQuestion) <> "" Then
+                Me.sResultsHTML = Me.sResultsHTML & vbTab & vbTab & IIf(Me.aCorrectAnswers(iQuestion) = 4, "<b>", "") & IIf(Me.bAlphaList, "D.) ", "4.) ") & Me.htmlentities(Me.aAnswer4(iQuestion)) & "<br />" & vbCrLf & IIf(Me.aCorrectAnswers(iQuestion) = 4, "</b>", "")
             End If
-            If Me.aAnswer5(qq) <> "" Then
-                Me.sResultsHTML = Me.sResultsHTML & vbTab & vbTab & IIf(Me.aCorrectAnswers(qq) = 5, "<b>", "") & IIf(Me.bAlphaList, "E.) ", "5.) ") & Me.htmlentities(Me.aAnswer5(qq)) & "<br />" & vbCrLf & IIf(Me.aCorrectAnswers(qq) = 5, "</b>", "")
+            If Me.aAnswer5(iQuestion) <> "" Then
+                Me.sResultsHTML = Me.sResultsHTML & vbTab & vbTab & IIf(Me.aCorrectAnswers(iQuestion) = 5, "<b>", "") & IIf(Me.bAlphaList, "E.) ", "5.) ") & Me.htmlentities(Me.aAnswer5(iQuestion)) & "<br />" & vbCrLf & IIf(Me.aCorrectAnswers(iQuestion) = 5, "</b>", "")
             End If
-            If Me.aAnswer6(qq) <> "" Then
-                Me.sResultsHTML = Me.sResultsHTML & vbTab & vbTab & IIf(Me.aCorrectAnswers(qq) = 6, "<b>", "") & IIf(Me.bAlphaList, "F.) ", "6.) ") & Me.htmlentities(Me.aAnswer6(qq)) & "<br />" & vbCrLf & IIf(Me.aCorrectAnswers(qq) = 6, "</b>", "")
+            If Me.aAnswer6(iQuestion) <> "" Then
+                Me.sResultsHTML = Me.sResultsHTML & vbTab & vbTab & IIf(Me.aCorrectAnswers(iQuestion) = 6, "<b>", "") & IIf(Me.bAlphaList, "F.) ", "6.) ") & Me.htmlentities(Me.aAnswer6(iQuestion)) & "<br />" & vbCrLf & IIf(Me.aCorrectAnswers(iQuestion) = 6, "</b>", "")
             End If
             Me.sResultsHTML = Me.sResultsHTML & vbCrLf & "</blockquote>" & vbCrLf
 
-            ' 0 means the question was not answered. Only 1 to 6 map to answer slots. Selection
+            ' 0 means the question was not answered. Only 1 to 6 map to answer slots. sSelection
             ' first holds the chosen text, and for a wrong answer it is overwritten with the
             ' correct text further down.
-            If Me.aAnswers(qq) = 0 Then
-                Selection = "No Answer Selected"
+            If Me.aAnswers(iQuestion) = 0 Then
+                sSelection = "No Answer Selected"
             End If
-            If Me.aAnswers(qq) = 1 Then
-                Selection = Me.aAnswer1(qq)
+            If Me.aAnswers(iQuestion) = 1 Then
+                sSelection = Me.aAnswer1(iQuestion)
             End If
-            If Me.aAnswers(qq) = 2 Then
-                Selection = Me.aAnswer2(qq)
+            If Me.aAnswers(iQuestion) = 2 Then
+                sSelection = Me.aAnswer2(iQuestion)
             End If
-            If Me.aAnswers(qq) = 3 Then
-                Selection = Me.aAnswer3(qq)
+            If Me.aAnswers(iQuestion) = 3 Then
+                sSelection = Me.aAnswer3(iQuestion)
             End If
-            If Me.aAnswers(qq) = 4 Then
-                Selection = Me.aAnswer4(qq)
+            If Me.aAnswers(iQuestion) = 4 Then
+                sSelection = Me.aAnswer4(iQuestion)
             End If
-            If Me.aAnswers(qq) = 5 Then
-                Selection = Me.aAnswer5(qq)
+            If Me.aAnswers(iQuestion) = 5 Then
+                sSelection = Me.aAnswer5(iQuestion)
             End If
-            If Me.aAnswers(qq) = 6 Then
-                Selection = Me.aAnswer6(qq)
+            If Me.aAnswers(iQuestion) = 6 Then
+                sSelection = Me.aAnswer6(iQuestion)
             End If
 
             ' Counts only the answer slots that are not empty, so a question with four filled
             ' answers gives 4 whatever its layout.
-            CQAnswersCount = 0
-            If Me.aAnswer1(qq) <> "" Then CQAnswersCount = CQAnswersCount + 1
-            If Me.aAnswer2(qq) <> "" Then CQAnswersCount = CQAnswersCount + 1
-            If Me.aAnswer3(qq) <> "" Then CQAnswersCount = CQAnswersCount + 1
-            If Me.aAnswer4(qq) <> "" Then CQAnswersCount = CQAnswersCount + 1
-            If Me.aAnswer5(qq) <> "" Then CQAnswersCount = CQAnswersCount + 1
-            If Me.aAnswer6(qq) <> "" Then CQAnswersCount = CQAnswersCount + 1
+            iAnswerCount = 0
+            If Me.aAnswer1(iQuestion) <> "" Then iAnswerCount = iAnswerCount + 1
+            If Me.aAnswer2(iQuestion) <> "" Then iAnswerCount = iAnswerCount + 1
+            If Me.aAnswer3(iQuestion) <> "" Then iAnswerCount = iAnswerCount + 1
+            If Me.aAnswer4(iQuestion) <> "" Then iAnswerCount = iAnswerCount + 1
+            If Me.aAnswer5(iQuestion) <> "" Then iAnswerCount = iAnswerCount + 1
+            If Me.aAnswer6(iQuestion) <> "" Then iAnswerCount = iAnswerCount + 1
             ' Adds one entry per question as "number_order:answer slots used:chosen:correct", with
             ' "/" between entries and none after the last. For example, "1_3:4:2:2/2_1:3:0:1".
-            QuestionGUIDS = QuestionGUIDS & qq & "_" & Me.aOrderList(qq) & ":" & CQAnswersCount & ":" & Me.aAnswers(qq) & ":" & Me.aCorrectAnswers(qq) & IIf(qq < Me.iTotalQuestions, "/", "")
+            sQuestionResults = sQuestionResults & iQuestion & "_" & Me.aOrderList(iQuestion) & ":" & iAnswerCount & ":" & Me.aAnswers(iQuestion) & ":" & Me.aCorrectAnswers(iQuestion) & IIf(iQuestion < Me.iTotalQuestions, "/", "")
 
             ' AlphaConvert is skipped for 0, so an unanswered question shows only "No Answer
             ' Selected".
-            Me.sResults = Me.sResults & vbNewLine & "You Answered: " & IIf(Me.aAnswers(qq) <> 0, Me.AlphaConvert(Me.aAnswers(qq)) & ".) ", "") & Selection & vbNewLine
-            Me.sResultsHTML = Me.sResultsHTML & "<br />" & vbNewLine & "<b>You Answered:</b> " & IIf(Me.aAnswers(qq) <> 0, Me.htmlentities(Me.AlphaConvert(Me.aAnswers(qq))) & ".) ", "") & Me.htmlentities(Selection) & "<br />" & vbNewLine
+            Me.sResults = Me.sResults & vbNewLine & "You Answered: " & IIf(Me.aAnswers(iQuestion) <> 0, Me.AlphaConvert(Me.aAnswers(iQuestion)) & ".) ", "") & sSelection & vbNewLine
+            Me.sResultsHTML = Me.sResultsHTML & "<br />" & vbNewLine & "<b>You Answered:</b> " & IIf(Me.aAnswers(iQuestion) <> 0, Me.htmlentities(Me.AlphaConvert(Me.aAnswers(iQuestion))) & ".) ", "") & Me.htmlentities(sSelection) & "<br />" & vbNewLine
 
-            If Me.aCorrectAnswers(qq) = Me.aAnswers(qq) Then
+            If Me.aCorrectAnswers(iQuestion) = Me.aAnswers(iQuestion) Then
                 Me.sResults = Me.sResults & vbNewLine & "You Are Correct!"
                 Me.sResultsHTML = Me.sResultsHTML & "<br />" & vbCrLf & "<b>You Are Correct!</b>"
-                HC = HC + 1
+                iCountCorrect = iCountCorrect + 1
             Else
-                If Me.aCorrectAnswers(qq) = 1 Then
-                    Selection = Me.aAnswer1(qq)
+                If Me.aCorrectAnswers(iQuestion) = 1 Then
+                    sSelection = Me.aAnswer1(iQuestion)
                 End If
-                If Me.aCorrectAnswers(qq) = 2 Then
-                    Selection = Me.aAnswer2(qq)
+                If Me.aCorrectAnswers(iQuestion) = 2 Then
+                    sSelection = Me.aAnswer2(iQuestion)
                 End If
-                If Me.aCorrectAnswers(qq) = 3 Then
-                    Selection = Me.aAnswer3(qq)
+                If Me.aCorrectAnswers(iQuestion) = 3 Then
+                    sSelection = Me.aAnswer3(iQuestion)
                 End If
-                If Me.aCorrectAnswers(qq) = 4 Then
-                    Selection = Me.aAnswer4(qq)
+                If Me.aCorrectAnswers(iQuestion) = 4 Then
+                    sSelection = Me.aAnswer4(iQuestion)
                 End If
-                If Me.aCorrectAnswers(qq) = 5 Then
-                    Selection = Me.aAnswer5(qq)
+                If Me.aCorrectAnswers(iQuestion) = 5 Then
+                    sSelection = Me.aAnswer5(iQuestion)
                 End If
-                If Me.aCorrectAnswers(qq) = 6 Then
-                    Selection = Me.aAnswer6(qq)
+                If Me.aCorrectAnswers(iQuestion) = 6 Then
+                    sSelection = Me.aAnswer6(iQuestion)
                 End If
                 ' When bUnregistered is set, a correct answer above slot 3 whose text is empty is
                 ' shown as a fixed notice instead of a blank.
-                Me.sResults = Me.sResults & vbNewLine & "You Are Incorrect!" & vbNewLine & "The Correct Answer Is: " & Me.AlphaConvert(Me.aCorrectAnswers(qq)) & ".) " & IIf(Me.bUnregistered = True And Selection = "" And Me.aCorrectAnswers(qq) > 3, "UNKNOWN ANSWER - Feature not available in Trial Version!", Selection)
-                Me.sResultsHTML = Me.sResultsHTML & "<br />" & vbCrLf & "<b>You Are Incorrect!</b><br />" & vbCrLf & "<b>The Correct Answer Is:</b> " & Me.AlphaConvert(Me.aCorrectAnswers(qq)) & ".) " & Me.htmlentities(IIf(Me.bUnregistered = True And Selection = "" And Me.aCorrectAnswers(qq) > 3, "UNKNOWN ANSWER - Feature not available in Trial Version!", Selection))
+                Me.sResults = Me.sResults & vbNewLine & "You Are Incorrect!" & vbNewLine & "The Correct Answer Is: " & Me.AlphaConvert(Me.aCorrectAnswers(iQuestion)) & ".) " & IIf(Me.bUnregistered = True And sSelection = "" And Me.aCorrectAnswers(iQuestion) > 3, "UNKNOWN ANSWER - Feature not available in Trial Version!", sSelection)
+                Me.sResultsHTML = Me.sResultsHTML & "<br />" & vbCrLf & "<b>You Are Incorrect!</b><br />" & vbCrLf & "<b>The Correct Answer Is:</b> " & Me.AlphaConvert(Me.aCorrectAnswers(iQuestion)) & ".) " & Me.htmlentities(IIf(Me.bUnregistered = True And sSelection = "" And Me.aCorrectAnswers(iQuestion) > 3, "UNKNOWN ANSWER - Feature not available in Trial Version!", sSelection))
 
-                If Trim((Me.aDescriptions(qq))) <> "" Then
-                    Me.sResults = Me.sResults & vbNewLine & vbNewLine & "Reason: " & Me.aDescriptions(qq)
+                If Trim((Me.aDescriptions(iQuestion))) <> "" Then
+                    Me.sResults = Me.sResults & vbNewLine & vbNewLine & "Reason: " & Me.aDescriptions(iQuestion)
                 End If
-                If Trim((Me.aDescriptions(qq))) <> "" Then
-                    Me.sResultsHTML = Me.sResultsHTML & "<br />" & vbCrLf & "&nbsp;<br />" & vbCrLf & "<b>Reason:</b> " & Me.htmlentities((Me.aDescriptions(qq)))
+                If Trim((Me.aDescriptions(iQuestion))) <> "" Then
+                    Me.sResultsHTML = Me.sResultsHTML & "<br />" & vbCrLf & "&nbsp;<br />" & vbCrLf & "<b>Reason:</b> " & Me.htmlentities((Me.aDescriptions(iQuestion)))
                 End If
 
-                HCWrong = HCWrong + 1
+                iCountWrong = iCountWrong + 1
             End If
             Me.sResults = Me.sResults & vbNewLine & vbNewLine
             Me.sResultsHTML = Me.sResultsHTML & "<br />" & vbCrLf & "&nbsp;<br />" & vbCrLf
@@ -229,56 +229,56 @@ Partial Public Class frmMain
         Next
         ' Int truncates, so 7 of 9 correct gives 77.77... and shows 77. This expects
         ' iTotalQuestions to be at least 1.
-        qqqqqqq = "Your Score: " & Int((100 / Me.iTotalQuestions) * HC) & "%<%%__bargraph__%%>" & vbNewLine & "You Answered " & HC & " Question(s) Out Of " & Me.iTotalQuestions & " Correctly."
-        qqqqqq = "<b><font size=""+1"">Your Score: " & Int((100 / Me.iTotalQuestions) * HC) & "%</font><%%__bargraph__%%>" & "You Answered " & HC & " Question(s) Out Of " & Me.iTotalQuestions & " Correctly.</b>"
+        sScoreText = "Your Score: " & Int((100 / Me.iTotalQuestions) * iCountCorrect) & "%<%%__bargraph__%%>" & vbNewLine & "You Answered " & iCountCorrect & " Question(s) Out Of " & Me.iTotalQuestions & " Correctly."
+        sScoreHTML = "<b><font size=""+1"">Your Score: " & Int((100 / Me.iTotalQuestions) * iCountCorrect) & "%</font><%%__bargraph__%%>" & "You Answered " & iCountCorrect & " Question(s) Out Of " & Me.iTotalQuestions & " Correctly.</b>"
 
-        qqqqq = vbNewLine & vbNewLine & "0% [__________________________________________________] 100%" & vbNewLine
+        sBarGraph = vbNewLine & vbNewLine & "0% [__________________________________________________] 100%" & vbNewLine
         ' Turns the first score/2 of the 50 underscores into "|". For example, 80% changes 40
         ' underscores and leaves 10.
-        qqqqq = Replace(qqqqq, "_", "|", 1, Int((100 / Me.iTotalQuestions) * HC) / 2, CompareMethod.Text)
+        sBarGraph = Replace(sBarGraph, "_", "|", 1, Int((100 / Me.iTotalQuestions) * iCountCorrect) / 2, CompareMethod.Text)
 
-        qqqqqqq = Replace(qqqqqqq, "<%%__bargraph__%%>", qqqqq, 1, -1, CompareMethod.Text)
+        sScoreText = Replace(sScoreText, "<%%__bargraph__%%>", sBarGraph, 1, -1, CompareMethod.Text)
 
 
-        qqqq = "<table width=""500"" border=""0"" cellspacing=""4"" cellpadding=""0"">" & vbNewLine & _
+        sBarGraphHTML = "<table width=""500"" border=""0"" cellspacing=""4"" cellpadding=""0"">" & vbNewLine & _
                 "  <tr>" & vbNewLine & _
                 "    <td align=""right"" valign=""middle"">0%</td>" & vbNewLine & _
                 "    <td align=""center"" valign=""middle""><table border=""0"" cellpadding=""0"" cellspacing=""0"" style=""border: 1px solid #000000; height: 20px;"" width=""400"">" & vbNewLine & _
                 "  <tr>" & vbNewLine & _
-                "    <td width=""" & Int((100 / Me.iTotalQuestions) * HC) * 4 & """ bgcolor=""#0000ff"" style=""background: #0000ff""></td>" & vbNewLine & _
-                "    <td width=""" & 400 - (Int((100 / Me.iTotalQuestions) * HC) * 4) & """ bgcolor=""#ffffff"" style=""background: #ffffff""></td>" & vbNewLine & _
+                "    <td width=""" & Int((100 / Me.iTotalQuestions) * iCountCorrect) * 4 & """ bgcolor=""#0000ff"" style=""background: #0000ff""></td>" & vbNewLine & _
+                "    <td width=""" & 400 - (Int((100 / Me.iTotalQuestions) * iCountCorrect) * 4) & """ bgcolor=""#ffffff"" style=""background: #ffffff""></td>" & vbNewLine & _
                 "  </tr>" & vbNewLine & _
                 "</table></td>" & vbNewLine & _
                 "    <td valign=""middle"" align=""left"">100%</td>" & vbNewLine & _
                 "  </tr>" & vbNewLine & _
                 "</table>" & vbNewLine
-        qqqqqq = Replace(qqqqqq, "<%%__bargraph__%%>", qqqq, 1, -1, CompareMethod.Text)
+        sScoreHTML = Replace(sScoreHTML, "<%%__bargraph__%%>", sBarGraphHTML, 1, -1, CompareMethod.Text)
 
-        qqq = ""
+        sPassFail = ""
 
-        ' A pass mark of 0 or less shows no pass or fail text, and qqq stays empty, so the window
-        ' and HTML titles get no suffix.
+        ' A pass mark of 0 or less shows no pass or fail text, and sPassFail stays empty, so the
+        ' window and HTML titles get no suffix.
         If Me.iPassMark > 0 Then
             ' The pass test uses the truncated score, so a 79.9 against a pass mark of 80 counts
             ' as a fail.
-            If Int((100 / Me.iTotalQuestions) * HC) >= Me.iPassMark Then
-                qqqqqqq = qqqqqqq & vbNewLine & vbNewLine & "Congratulations! You Have Passed!"
-                qqqqqq = qqqqqq & "<br />" & vbCrLf & "&nbsp;<br />" & vbCrLf & "<b><font size=""+2"">Congratulations! You Have Passed!</font></b>"
-                qqq = " - You Passed!"
+            If Int((100 / Me.iTotalQuestions) * iCountCorrect) >= Me.iPassMark Then
+                sScoreText = sScoreText & vbNewLine & vbNewLine & "Congratulations! You Have Passed!"
+                sScoreHTML = sScoreHTML & "<br />" & vbCrLf & "&nbsp;<br />" & vbCrLf & "<b><font size=""+2"">Congratulations! You Have Passed!</font></b>"
+                sPassFail = " - You Passed!"
             Else
-                qqqqqqq = qqqqqqq & vbNewLine & vbNewLine & "Sorry, But You Have Failed."
-                qqqqqqq = qqqqqqq & vbNewLine & "A Score Of " & Me.iPassMark & "% Or Higher Is Required To Pass"
-                qqqqqq = qqqqqq & "<br />" & vbCrLf & "&nbsp;<br />" & vbCrLf & "<b><font size=""+2"">Sorry, But You Have Failed.</font></b>"
-                qqqqqq = qqqqqq & "<br />" & vbCrLf & "<b>A Score Of " & Me.iPassMark & "% Or Higher Is Required To Pass</b>"
-                qqq = " - You Failed! (A Score Of " & Me.iPassMark & "% Or Above Is Required)"
+                sScoreText = sScoreText & vbNewLine & vbNewLine & "Sorry, But You Have Failed."
+                sScoreText = sScoreText & vbNewLine & "A Score Of " & Me.iPassMark & "% Or Higher Is Required To Pass"
+                sScoreHTML = sScoreHTML & "<br />" & vbCrLf & "&nbsp;<br />" & vbCrLf & "<b><font size=""+2"">Sorry, But You Have Failed.</font></b>"
+                sScoreHTML = sScoreHTML & "<br />" & vbCrLf & "<b>A Score Of " & Me.iPassMark & "% Or Higher Is Required To Pass</b>"
+                sPassFail = " - You Failed! (A Score Of " & Me.iPassMark & "% Or Above Is Required)"
             End If
         End If
 
         ' The detailed-results heading goes into the summary block, so it lands at the
         ' placeholder, just before the question blocks that follow the header.
-        qqqqqqq = qqqqqqq & vbNewLine & "--------------------------------------------------------------------" & vbNewLine & vbNewLine & "Detailed Results:" & vbNewLine & vbNewLine
+        sScoreText = sScoreText & vbNewLine & "--------------------------------------------------------------------" & vbNewLine & vbNewLine & "Detailed Results:" & vbNewLine & vbNewLine
 
-        qqqqqq = qqqqqq & "<br />" & vbCrLf & "<hr style=""margin: 0px; padding: 0px"" align=""left"" width=""80%"">" & vbCrLf & "&nbsp;<br />" & vbCrLf & "<b>Detailed Results:</b><br />" & vbCrLf & "&nbsp;<br />" & vbCrLf
+        sScoreHTML = sScoreHTML & "<br />" & vbCrLf & "<hr style=""margin: 0px; padding: 0px"" align=""left"" width=""80%"">" & vbCrLf & "&nbsp;<br />" & vbCrLf & "<b>Detailed Results:</b><br />" & vbCrLf & "&nbsp;<br />" & vbCrLf
 
         Me.sResults = _sResults & Join(arrResults.ToArray(), "")
         Me.sResultsHTML = _sResultsHTML & Join(arrResultsHTML.ToArray(), "")
@@ -287,8 +287,8 @@ Partial Public Class frmMain
         arrResultsHTML.Clear()
         arrResults = Nothing
         arrResultsHTML = Nothing
-        Me.sResults = Replace(Me.sResults, "<%%__results_total__%%>", qqqqqqq, 1, -1, CompareMethod.Text)
-        Me.sResultsHTML = Replace(Me.sResultsHTML, "<%%__results_total__%%>", qqqqqq, 1, -1, CompareMethod.Text)
+        Me.sResults = Replace(Me.sResults, "<%%__results_total__%%>", sScoreText, 1, -1, CompareMethod.Text)
+        Me.sResultsHTML = Replace(Me.sResultsHTML, "<%%__results_total__%%>", sScoreHTML, 1, -1, CompareMethod.Text)
 
         ' The question blocks are wrapped in a full HTML page. The title repeats the score and the
         ' pass or fail suffix, and the meta tags carry the quiz and session GUIDs.
@@ -298,7 +298,7 @@ Partial Public Class frmMain
                           "    <meta name=""GENERATOR"" content=""" & Me.htmlentities(FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).ProductName & " version " & FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).ProductVersion) & " by Jordan Sample"">" & vbNewLine & _
                           "    <meta name=""FenreRel_QGID"" content=""" & Me.sGUID & """>" & vbNewLine & _
                           "    <meta name=""FenreRel_QSID"" content=""" & Me.sSessionGUID & """>" & vbCrLf & _
-                          "    <title>" & "FenreRel - Results: " & Int((100 / Me.iTotalQuestions) * HC) & "% (" & HC & " of " & Me.iTotalQuestions & " Correct)" & qqq & "</title>" & vbNewLine & _
+                          "    <title>" & "FenreRel - Results: " & Int((100 / Me.iTotalQuestions) * iCountCorrect) & "% (" & iCountCorrect & " of " & Me.iTotalQuestions & " Correct)" & sPassFail & "</title>" & vbNewLine & _
                           "  </head>" & vbNewLine & _
                           "<body>" & vbNewLine & _
                           "<span style=""font-family:'Courier New', Courier, monospace;"">" & vbNewLine & _
@@ -346,24 +346,24 @@ Partial Public Class frmMain
         Me.MaximizeBox = True
         Me.MinimumSize = System.Drawing.Size.Empty
         Me.MaximumSize = System.Drawing.Size.Empty
-        Me.Text = "FenreRel - Results: " & Int((100 / Me.iTotalQuestions) * HC) & "% (" & HC & " of " & Me.iTotalQuestions & " Correct)" & qqq
+        Me.Text = "FenreRel - Results: " & Int((100 / Me.iTotalQuestions) * iCountCorrect) & "% (" & iCountCorrect & " of " & Me.iTotalQuestions & " Correct)" & sPassFail
 
         Try : SaveSetting("Jordan Sample\FenreRel", "Results", "LastDate", Now().ToString) : Catch ex As Exception : End Try
         ' Fields in this history value are joined by "/". Slashes inside the file name, title and
         ' times are stored as "\/". The question entries go last and keep their own bare "/"
         ' separators. The section holds one value per session, named by the session GUID.
-        Try : SaveSetting("Jordan Sample\FenreRel", "Results\" & Me.sGUID, CStr(Me.sSessionGUID), Replace(Trim(System.IO.Path.GetFileName(Me.sSourceFileName)), "/", "\/") & "/" & Replace(Trim(Me.lblTestName.Text), "/", "\/") & "/" & Int((100 / Me.iTotalQuestions) * HC) & "/" & HC & " of " & Me.iTotalQuestions & "/" & Replace(Me.sBeginTime, "/", "\/") & "/" & Replace(Me.sFinishTime, "/", "\/") & "/" & QuestionGUIDS) : SaveSetting("Jordan Sample\FenreRel", "Results\" & Me.sGUID, "", Trim(Me.lblTestName.Text)) : Catch ex As Exception : End Try
+        Try : SaveSetting("Jordan Sample\FenreRel", "Results\" & Me.sGUID, Me.sSessionGUID, Replace(Trim(System.IO.Path.GetFileName(Me.sSourceFileName)), "/", "\/") & "/" & Replace(Trim(Me.lblTestName.Text), "/", "\/") & "/" & Int((100 / Me.iTotalQuestions) * iCountCorrect) & "/" & iCountCorrect & " of " & Me.iTotalQuestions & "/" & Replace(Me.sBeginTime, "/", "\/") & "/" & Replace(Me.sFinishTime, "/", "\/") & "/" & sQuestionResults) : SaveSetting("Jordan Sample\FenreRel", "Results\" & Me.sGUID, "", Trim(Me.lblTestName.Text)) : Catch ex As Exception : End Try
 
 
         Try
             ' A missing, non-numeric or below-1 count restarts at 1. Otherwise it goes up by one.
             ' Trim removes the leading space that Str puts before a positive number.
-            Dim qqg As String = GetSetting("Jordan Sample\FenreRel", "Results", "Count", "0")
-            If IsNumeric(qqg) Then
-                If Val(qqg) < 1 Then
+            Dim sCount As String = GetSetting("Jordan Sample\FenreRel", "Results", "Count", "0")
+            If IsNumeric(sCount) Then
+                If Val(sCount) < 1 Then
                     SaveSetting("Jordan Sample\FenreRel", "Results", "Count", "1")
                 Else
-                    SaveSetting("Jordan Sample\FenreRel", "Results", "Count", Trim(Str(Val(qqg) + 1)))
+                    SaveSetting("Jordan Sample\FenreRel", "Results", "Count", Trim(Str(Val(sCount) + 1)))
                 End If
             Else
                 SaveSetting("Jordan Sample\FenreRel", "Results", "Count", "1")
@@ -424,39 +424,39 @@ Partial Public Class frmMain
                         xmlR.WriteString("results", "taker", Replace(System.Environment.UserName, "@", "\@") & "@" & Replace(System.Environment.MachineName, "@", "\@"))
                         xmlR.WriteString("results", "authuser", Me.sAuthUser)
                         xmlR.WriteString("results", "authkey", Me.sAuthKey)
-                        xmlR.WriteString("results", "score", Trim(Str(Int((100 / Me.iTotalQuestions) * HC))))
+                        xmlR.WriteString("results", "score", Trim(Str(Int((100 / Me.iTotalQuestions) * iCountCorrect))))
                         xmlR.WriteString("results", "pass", CStr(Me.iPassMark))
                         xmlR.WriteString("results", "time", CStr(Me.iTimeLimit))
                         xmlR.WriteString("results", "alphalist", IIf(Me.bAlphaList, "yes", "no"))
                         xmlR.WriteString("results", "quizguid", Me.sGUID)
-                        xmlR.WriteString("results", "guid", CStr(Me.sSessionGUID))
-                        Dim tmpCQAnswersCount As Integer = 0
-                        For qq = 1 To Me.iTotalQuestions
-                            tmpCQAnswersCount = 0
-                            If Me.aAnswer1(qq) <> "" Then tmpCQAnswersCount = tmpCQAnswersCount + 1
-                            If Me.aAnswer2(qq) <> "" Then tmpCQAnswersCount = tmpCQAnswersCount + 1
-                            If Me.aAnswer3(qq) <> "" Then tmpCQAnswersCount = tmpCQAnswersCount + 1
-                            If Me.aAnswer4(qq) <> "" Then tmpCQAnswersCount = tmpCQAnswersCount + 1
-                            If Me.aAnswer5(qq) <> "" Then tmpCQAnswersCount = tmpCQAnswersCount + 1
-                            If Me.aAnswer6(qq) <> "" Then tmpCQAnswersCount = tmpCQAnswersCount + 1
+                        xmlR.WriteString("results", "guid", Me.sSessionGUID)
+                        Dim iUploadAnswerCount As Integer = 0
+                        For iQuestion = 1 To Me.iTotalQuestions
+                            iUploadAnswerCount = 0
+                            If Me.aAnswer1(iQuestion) <> "" Then iUploadAnswerCount = iUploadAnswerCount + 1
+                            If Me.aAnswer2(iQuestion) <> "" Then iUploadAnswerCount = iUploadAnswerCount + 1
+                            If Me.aAnswer3(iQuestion) <> "" Then iUploadAnswerCount = iUploadAnswerCount + 1
+                            If Me.aAnswer4(iQuestion) <> "" Then iUploadAnswerCount = iUploadAnswerCount + 1
+                            If Me.aAnswer5(iQuestion) <> "" Then iUploadAnswerCount = iUploadAnswerCount + 1
+                            If Me.aAnswer6(iQuestion) <> "" Then iUploadAnswerCount = iUploadAnswerCount + 1
                             ' The original question number is written only for randomized quizzes.
-                            If Me.bRandomizedQuiz Then xmlR.WriteString("question" & qq, "question", Me.aOrderList(qq))
-                            xmlR.WriteString("question" & qq, "answers", tmpCQAnswersCount)
-                            xmlR.WriteString("question" & qq, "answer", Me.aAnswers(qq))
-                            xmlR.WriteString("question" & qq, "correct", Me.aCorrectAnswers(qq))
+                            If Me.bRandomizedQuiz Then xmlR.WriteString("question" & iQuestion, "question", Me.aOrderList(iQuestion))
+                            xmlR.WriteString("question" & iQuestion, "answers", iUploadAnswerCount)
+                            xmlR.WriteString("question" & iQuestion, "answer", Me.aAnswers(iQuestion))
+                            xmlR.WriteString("question" & iQuestion, "correct", Me.aCorrectAnswers(iQuestion))
                         Next
 
                         ShowStatus("Uploading Results", True, True, True, True)
-                        Dim touri As Object = GetSetting("Jordan Sample\FenreRel", "Settings", "ResultsUploadURL", "https://www.quizresults.example/frontend/results/postresults.php")
+                        Dim sUploadURL As String = GetSetting("Jordan Sample\FenreRel", "Settings", "ResultsUploadURL", "https://www.quizresults.example/frontend/results/postresults.php")
                         Try
                             Dim wc As WebClient = New WebClient()
-                            Dim bres() As Byte = wc.UploadFile(touri, "POST", sTempFileResultsXML)
+                            Dim bres() As Byte = wc.UploadFile(sUploadURL, "POST", sTempFileResultsXML)
                             Dim htmlChars = New ASCIIEncoding()
                             ' The reply is checked case-insensitively for the success tag. A
                             ' failed reply gets one more upload, and the result of that second
                             ' upload is not checked.
                             If InStr(LCase(htmlChars.GetString(bres)), "<result>success</result>") = 0 Then
-                                bres = wc.UploadFile(touri, "POST", sTempFileResultsXML)
+                                bres = wc.UploadFile(sUploadURL, "POST", sTempFileResultsXML)
                             End If
                         Catch ex As Exception
                         End Try

@@ -147,8 +147,8 @@ Partial Public Class frmMain
 
     Dim sSourceFileName As String = ""
 
-    Dim sPackageCurrentVersion As Object = "1.0.3" 'increment this when the package structure changes
-    Dim sResultsCurrentVersion As Object = "1.0.1" 'increment this when the package structure is changed
+    Dim sPackageCurrentVersion As String = "1.0.3" 'increment this when the package structure changes
+    Dim sResultsCurrentVersion As String = "1.0.1" 'increment this when the package structure is changed
 
     Dim bAlphaList As Boolean = False
     Dim bGenerateResultsXML As Boolean = False
@@ -167,7 +167,7 @@ Partial Public Class frmMain
     ''' Same GUID formatting as sGUID but without a version suffix. A fresh value is made for every
     ''' form instance, so it differs on each run.
     ''' </summary>
-    Dim sSessionGUID As Object = Replace(UCase(System.Guid.NewGuid().ToString()), "-", "")
+    Dim sSessionGUID As String = Replace(UCase(System.Guid.NewGuid().ToString()), "-", "")
 
     Dim bUnregistered As Boolean = False
     Dim bTrulyUnregistered As Boolean = False
