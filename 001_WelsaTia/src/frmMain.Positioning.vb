@@ -112,17 +112,17 @@ Partial Public Class frmMain
         If bIsChanged = True Then
             ' The result stays Cancel unless a prompt answers. When bCSCEQ is True, the prompt is
             ' skipped and the answer is treated as No.
-            Dim sMsgBoxResult As MsgBoxResult = MsgBoxResult.Cancel
+            Dim btnResult As MsgBoxResult = MsgBoxResult.Cancel
             If bCSCEQ = False Then
                 Try
-                    sMsgBoxResult = MsgBox("The " & IIf(sLastOpenedFile = "", "Untitled", Chr(34) & Path.GetFileName(sLastOpenedFile) & Chr(34)) & " Quiz Package file has changed." & vbNewLine & vbNewLine & "Do you want to save the changes?", CType(MsgBoxStyle.DefaultButton3 + MsgBoxStyle.OkCancel + MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.Critical + MsgBoxStyle.Question, MsgBoxStyle))
+                    btnResult = MsgBox("The " & IIf(sLastOpenedFile = "", "Untitled", Chr(34) & Path.GetFileName(sLastOpenedFile) & Chr(34)) & " Quiz Package file has changed." & vbNewLine & vbNewLine & "Do you want to save the changes?", CType(MsgBoxStyle.DefaultButton3 + MsgBoxStyle.OkCancel + MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.Critical + MsgBoxStyle.Question, MsgBoxStyle))
                 Catch ex As Exception
-                    sMsgBoxResult = MsgBox("The Quiz Package file has changed." & vbNewLine & vbNewLine & "Do you want to save the changes?", CType(MsgBoxStyle.DefaultButton3 + MsgBoxStyle.OkCancel + MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.Critical + MsgBoxStyle.Question, MsgBoxStyle))
+                    btnResult = MsgBox("The Quiz Package file has changed." & vbNewLine & vbNewLine & "Do you want to save the changes?", CType(MsgBoxStyle.DefaultButton3 + MsgBoxStyle.OkCancel + MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.Critical + MsgBoxStyle.Question, MsgBoxStyle))
                 End Try
             Else
-                sMsgBoxResult = MsgBoxResult.No
+                btnResult = MsgBoxResult.No
             End If
-            If sMsgBoxResult = MsgBoxResult.Yes Then
+            If btnResult = MsgBoxResult.Yes Then
                 ' If the save fails, closing is cancelled so the changes are kept in memory.
                 If SaveQuiz(CType(IIf(sLastOpenedFile <> "", True, False), Boolean)) = False Then
                     e.Cancel = True
@@ -130,9 +130,9 @@ Partial Public Class frmMain
                 Else
                     e.Cancel = False
                 End If
-            ElseIf sMsgBoxResult = MsgBoxResult.No Then
+            ElseIf btnResult = MsgBoxResult.No Then
                 e.Cancel = False
-            ElseIf sMsgBoxResult = MsgBoxResult.Cancel Then
+            ElseIf btnResult = MsgBoxResult.Cancel Then
                 e.Cancel = True
                 Exit Sub
             End If
@@ -301,18 +301,18 @@ Partial Public Class frmMain
                 sHeight = Me.Height.ToString
             End If
 
-            Dim sX As Long = 0
-            Dim sY As Long = 0
+            Dim lTotalWidth As Long = 0
+            Dim lScreenHeight As Long = 0
 
-            ' After the loop, sX is the total width of all working areas and sY is the height of
-            ' the last screen. sScreen keeps the last screen whose test passed.
-            For sScreens As Integer = 0 To Screen.AllScreens.Length - 1
-                If (Me.Left + IIf(WindowState = 2, Math.Abs(Val([sTop])), 0) >= sX And Me.Right - IIf(WindowState = 2, Math.Abs(Val([sTop])), 0) <= sX + Screen.AllScreens(sScreens).WorkingArea.Width) Or Me.Top >= sY And Me.Bottom <= sY + Screen.AllScreens(sScreens).WorkingArea.Height Then
-                    sScreen = sScreens.ToString
+            ' After the loop, lTotalWidth is the total width of all working areas and lScreenHeight is
+            ' the height of the last screen. sScreen keeps the last screen whose test passed.
+            For iScreen As Integer = 0 To Screen.AllScreens.Length - 1
+                If (Me.Left + IIf(WindowState = 2, Math.Abs(Val([sTop])), 0) >= lTotalWidth And Me.Right - IIf(WindowState = 2, Math.Abs(Val([sTop])), 0) <= lTotalWidth + Screen.AllScreens(iScreen).WorkingArea.Width) Or Me.Top >= lScreenHeight And Me.Bottom <= lScreenHeight + Screen.AllScreens(iScreen).WorkingArea.Height Then
+                    sScreen = iScreen.ToString
                 End If
-                sX += Screen.AllScreens(sScreens).WorkingArea.Width
-                sY = Screen.AllScreens(sScreens).WorkingArea.Height
-            Next sScreens
+                lTotalWidth += Screen.AllScreens(iScreen).WorkingArea.Width
+                lScreenHeight = Screen.AllScreens(iScreen).WorkingArea.Height
+            Next iScreen
 
             Dim bUseActual As Boolean = True
 
@@ -332,12 +332,12 @@ Partial Public Class frmMain
                     End If
                 End If
 
-                If CDbl(sLeft) > sX Then
+                If CDbl(sLeft) > lTotalWidth Then
                     bUseActual = False
                 End If
 
 
-                If CDbl([sTop]) > sY Then
+                If CDbl([sTop]) > lScreenHeight Then
                     bUseActual = False
                 End If
             End If
@@ -371,7 +371,7 @@ Partial Public Class frmMain
             Return False
         End Try
     End Function
-    Public Function ResetPositioning(ByVal sOrigX As Long, ByVal sOrigY As Long, ByVal sOrigW As Long, ByVal sOrigH As Long, ByVal sOrigWS As FormWindowState)
+    Public Function ResetPositioning(ByVal lOrigX As Long, ByVal lOrigY As Long, ByVal lOrigW As Long, ByVal lOrigH As Long, ByVal oOrigWS As FormWindowState)
         Try
             ' The bounds are applied in Normal state, and the original state is put back
             ' afterwards.
@@ -379,13 +379,13 @@ Partial Public Class frmMain
                 WindowState = System.Windows.Forms.FormWindowState.Normal
             End If
 
-            Me.Width = CInt(sOrigW)
-            Me.Height = CInt(sOrigH)
-            Me.Left = CInt(sOrigX)
-            Me.Top = CInt(sOrigY)
+            Me.Width = CInt(lOrigW)
+            Me.Height = CInt(lOrigH)
+            Me.Left = CInt(lOrigX)
+            Me.Top = CInt(lOrigY)
 
-            If WindowState <> sOrigWS Then
-                WindowState = sOrigWS
+            If WindowState <> oOrigWS Then
+                WindowState = oOrigWS
             End If
 
             ' StartPosition only takes effect before the form is first shown.
@@ -401,11 +401,11 @@ Partial Public Class frmMain
 
         ' The current bounds and state are captured first, so any failure can put the window back
         ' through ResetPositioning.
-        Dim sOrigX As Long = Me.Left
-        Dim sOrigY As Long = Me.Top
-        Dim sOrigW As Long = Me.Width
-        Dim sOrigH As Long = Me.Height
-        Dim sOrigWS As FormWindowState = WindowState
+        Dim lOrigX As Long = Me.Left
+        Dim lOrigY As Long = Me.Top
+        Dim lOrigW As Long = Me.Width
+        Dim lOrigH As Long = Me.Height
+        Dim oOrigWS As FormWindowState = WindowState
 
         Try
 
@@ -438,20 +438,20 @@ Partial Public Class frmMain
                         Return False
                     End If
 
-                    Dim sX As Long = 0
-                    Dim sY(Screen.AllScreens.Length - 1) As Long
+                    Dim lTotalWidth As Long = 0
+                    Dim aScreenHeights(Screen.AllScreens.Length - 1) As Long
 
-                    For sScreens As Integer = 0 To UBound(sY)
-                        sY(sScreens) = 0
+                    For iScreen As Integer = 0 To UBound(aScreenHeights)
+                        aScreenHeights(iScreen) = 0
                     Next
 
-                    For sScreens As Integer = 0 To Screen.AllScreens.Length - 1
-                        If (Me.Left + IIf(WindowState = 2, Math.Abs(Val(_sTop)), 0) >= sX And Me.Right - IIf(WindowState = 2, Math.Abs(Val(_sTop)), 0) <= sX + Screen.AllScreens(sScreens).WorkingArea.Width) Or Me.Top >= sY(sScreens) And Me.Bottom <= sY(sScreens) + Screen.AllScreens(sScreens).WorkingArea.Height Then
+                    For iScreen As Integer = 0 To Screen.AllScreens.Length - 1
+                        If (Me.Left + IIf(WindowState = 2, Math.Abs(Val(_sTop)), 0) >= lTotalWidth And Me.Right - IIf(WindowState = 2, Math.Abs(Val(_sTop)), 0) <= lTotalWidth + Screen.AllScreens(iScreen).WorkingArea.Width) Or Me.Top >= aScreenHeights(iScreen) And Me.Bottom <= aScreenHeights(iScreen) + Screen.AllScreens(iScreen).WorkingArea.Height Then
 
                         End If
-                        sX += Screen.AllScreens(sScreens).WorkingArea.Width
-                        sY(sScreens) = Screen.AllScreens(sScreens).WorkingArea.Height
-                    Next sScreens
+                        lTotalWidth += Screen.AllScreens(iScreen).WorkingArea.Width
+                        aScreenHeights(iScreen) = Screen.AllScreens(iScreen).WorkingArea.Height
+                    Next iScreen
 
                     Dim bUseActual As Boolean = True
 
@@ -467,13 +467,13 @@ Partial Public Class frmMain
                             End If
                         End If
 
-                        If CDbl(_sLeft) > sX Then
+                        If CDbl(_sLeft) > lTotalWidth Then
                             bUseActual = False
                         End If
 
-                        ' If the saved screen index no longer exists, indexing sY or AllScreens
-                        ' throws, and the Catch restores the original bounds.
-                        If CDbl(_sTop) > sY(CInt(_sScreen)) Then
+                        ' If the saved screen index no longer exists, indexing aScreenHeights or
+                        ' AllScreens throws, and the Catch restores the original bounds.
+                        If CDbl(_sTop) > aScreenHeights(CInt(_sScreen)) Then
                             bUseActual = False
                         End If
                     End If
@@ -497,19 +497,19 @@ Partial Public Class frmMain
                                 ' This pulls the window back into reach. If its right edge is less
                                 ' than 50 px past the screen's left working edge, Left becomes 0.
                                 ' If Left is within 50 px of the total width, the right edge is
-                                ' aligned to it. For example, with sX 1920 and Left 1900, Left
-                                ' becomes 1920 - Width.
+                                ' aligned to it. For example, with lTotalWidth 1920 and Left 1900,
+                                ' Left becomes 1920 - Width.
                                 If Me.Left + Me.Width < Screen.AllScreens(CInt(_sScreen)).WorkingArea.Left + 50 Then
                                     Me.Left = 0
                                 End If
                                 If Me.Top + Me.Height < Screen.AllScreens(CInt(_sScreen)).WorkingArea.Top + 50 Then
                                     Me.Top = 0
                                 End If
-                                If Me.Left > sX - 50 Then
-                                    Me.Left = sX - Me.Width
+                                If Me.Left > lTotalWidth - 50 Then
+                                    Me.Left = lTotalWidth - Me.Width
                                 End If
-                                If Me.Top > sY(CInt(_sScreen)) - 50 Then
-                                    Me.Top = sY(CInt(_sScreen)) - Me.Height
+                                If Me.Top > aScreenHeights(CInt(_sScreen)) - 50 Then
+                                    Me.Top = aScreenHeights(CInt(_sScreen)) - Me.Height
                                 End If
 
                                 ' A saved minimized state (1) is not reapplied, so the window
@@ -528,18 +528,18 @@ Partial Public Class frmMain
 
                         Return True
                     Catch ex As Exception
-                        ResetPositioning(sOrigX, sOrigY, sOrigW, sOrigH, sOrigWS)
+                        ResetPositioning(lOrigX, lOrigY, lOrigW, lOrigH, oOrigWS)
                         Return False
                     End Try
                 Else
                     Return False
                 End If
             Else
-                ResetPositioning(sOrigX, sOrigY, sOrigW, sOrigH, sOrigWS)
+                ResetPositioning(lOrigX, lOrigY, lOrigW, lOrigH, oOrigWS)
                 Return False
             End If
         Catch ex As Exception
-            ResetPositioning(sOrigX, sOrigY, sOrigW, sOrigH, sOrigWS)
+            ResetPositioning(lOrigX, lOrigY, lOrigW, lOrigH, oOrigWS)
             Return False
         End Try
     End Function

@@ -1,6 +1,6 @@
 Imports System.Security.Cryptography
 Imports System.Math
-Imports System.text.regularexpressions
+Imports System.Text.RegularExpressions
 Imports System.Web
 Imports Chilkat
 Imports System.ComponentModel

@@ -1,4 +1,4 @@
-Imports System.io
+Imports System.IO
 
 Module modCSV
     ''' <summary>
@@ -78,20 +78,20 @@ AddLine:
                         ' alternate: even pieces lie outside, odd pieces inside. An empty outside
                         ' piece between two inside pieces stands for a doubled quote, so "" alone
                         ' is an empty field and "a""b" is a"b.
-                        Dim iSSplit As String() = sCheck.Split("""".ToCharArray())
+                        Dim aQuoteSplit As String() = sCheck.Split("""".ToCharArray())
 
                         ' A line with no quotes skips this pass and is split on every comma.
-                        If iSSplit.Length > 1 Then
+                        If aQuoteSplit.Length > 1 Then
                             sCheck = ""
 
-                            For j = 0 To iSSplit.Length - 1
-                                Dim sCheckPiece As String = iSSplit(j)
+                            For j = 0 To aQuoteSplit.Length - 1
+                                Dim sCheckPiece As String = aQuoteSplit(j)
 
                                 ' Commas in quoted pieces become the comma placeholder, so the
                                 ' split at the next comma only cuts between fields.
                                 If j Mod 2 = 1 Then
                                     sCheckPiece = sCheckPiece.Replace(",", sReplaceComma)
-                                ElseIf sCheckPiece = "" And j > 0 And j < iSSplit.Length - 1 Then
+                                ElseIf sCheckPiece = "" And j > 0 And j < aQuoteSplit.Length - 1 Then
                                     sCheckPiece = sReplaceQuote
                                 End If
                                 sCheck &= sCheckPiece
