@@ -9,7 +9,7 @@ Partial Public Class frmMain
     Public Function LoadQuestions(ByVal sFileName As String) As Boolean
 
         Dim bIsValid As Boolean
-        Dim q As Integer
+        Dim iPosition As Integer
         Dim arQuestions As ArrayList, arAnswer1 As ArrayList, arAnswer2 As ArrayList, arAnswer3 As ArrayList, arAnswer4 As ArrayList, arAnswer5 As ArrayList, arAnswer6 As ArrayList
         Dim sQUESTIONS() As String, sANSWER1() As String, sANSWER2() As String, sANSWER3() As String, sANSWER4() As String, sANSWER5() As String, sANSWER6() As String
         Dim iCORRECT() As Integer, sCORRECTDESC() As String, sIMAGE() As String
@@ -19,7 +19,7 @@ Partial Public Class frmMain
         Dim arCorrectAnswers As ArrayList, arDescriptions As ArrayList, arImages As ArrayList, arImages2 As ArrayList, arImages3 As ArrayList
         Dim bFoundAdditionalAnswers As Boolean
         Dim bFoundAdditionalImages As Boolean
-        Dim sAuthUserTemp As String = sFileName
+        Dim sPackageFileName As String = sFileName
         Dim oIniFile As IniFile
         Dim bResult As Boolean
 
@@ -123,7 +123,7 @@ Partial Public Class frmMain
 
             If File.Exists(sTempLocation & "eztester.ezq") Then
 
-                Dim sHashtable As New Hashtable
+                Dim htQuizData As New Hashtable
                 Dim oReadStream As New FileStream(sTempLocation & "eztester.ezq", FileMode.Open)
                 Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
                 ' The binder limits which types the table may contain. Any other type makes
@@ -131,24 +131,24 @@ Partial Public Class frmMain
                 ' is then taken as invalid below.
                 formatter.Binder = New QuizPackageBinder()
                 Try
-                    sHashtable = formatter.Deserialize(oReadStream)
+                    htQuizData = formatter.Deserialize(oReadStream)
                 Catch ex As Exception
                 Finally
                     oReadStream.Close()
                 End Try
 
-                arCorrectAnswers = sHashtable.Item("aCorrectAnswers")
-                arQuestions = sHashtable.Item("aQuestions")
-                arDescriptions = sHashtable.Item("aDescriptions")
-                arAnswer1 = sHashtable.Item("aAnswer1")
-                arAnswer2 = sHashtable.Item("aAnswer2")
-                arAnswer3 = sHashtable.Item("aAnswer3")
-                arAnswer4 = sHashtable.Item("aAnswer4")
-                arAnswer5 = sHashtable.Item("aAnswer5")
-                arAnswer6 = sHashtable.Item("aAnswer6")
-                arImages = sHashtable.Item("aImages")
-                arImages2 = sHashtable.Item("aImages2")
-                arImages3 = sHashtable.Item("aImages3")
+                arCorrectAnswers = htQuizData.Item("aCorrectAnswers")
+                arQuestions = htQuizData.Item("aQuestions")
+                arDescriptions = htQuizData.Item("aDescriptions")
+                arAnswer1 = htQuizData.Item("aAnswer1")
+                arAnswer2 = htQuizData.Item("aAnswer2")
+                arAnswer3 = htQuizData.Item("aAnswer3")
+                arAnswer4 = htQuizData.Item("aAnswer4")
+                arAnswer5 = htQuizData.Item("aAnswer5")
+                arAnswer6 = htQuizData.Item("aAnswer6")
+                arImages = htQuizData.Item("aImages")
+                arImages2 = htQuizData.Item("aImages2")
+                arImages3 = htQuizData.Item("aImages3")
 
             End If
 
@@ -265,7 +265,7 @@ Partial Public Class frmMain
             Try
                 ' The recursive delete runs only when loading moved away from the selected file
                 ' and the folder lies under the user's temp path.
-                If sFileName <> sAuthUserTemp And InStr(LCase(sTempLocation), LCase(Path.GetTempPath)) > 0 Then
+                If sFileName <> sPackageFileName And InStr(LCase(sTempLocation), LCase(Path.GetTempPath)) > 0 Then
                     Directory.Delete(sTempLocation, True)
                 End If
 
@@ -504,7 +504,6 @@ Partial Public Class frmMain
             If UBound(sQuizPassword) = 0 And (bUnregistered = False Or bTrulyUnregistered = False) Then
 
                 Dim sCurrentPassword As String
-                Dim bChanged As Object
 
                 ' The stored password is upper-cased and trimmed before comparison.
                 sCurrentPassword = UCase(Trim(Path.GetFileNameWithoutExtension(sQuizPassword(0))))
@@ -530,7 +529,6 @@ PasswordAgain:
                     End Try
 
                     ShowStatus("", False, True, True, False)
-                    bChanged = False
 
                     MsgBox("A password is required to open this Quiz Package", MsgBoxStyle.Exclamation, "FenreRel - Password Required!")
 
@@ -566,7 +564,6 @@ PasswordAgain:
                             Catch ex As Exception
                             End Try
 
-                            bChanged = False
 
                             bResult = False
                             GoTo results
@@ -945,47 +942,47 @@ PasswordAgain:
 
             ' The list holds the original question numbers 1..iTotalQuestions, shuffled only for
             ' paying, randomized quizzes.
-            Dim arRandomString As New ArrayList
+            Dim arQuestionOrder As New ArrayList
 
             For iCounter = 1 To iTotalQuestions
-                arRandomString.Add(iCounter)
+                arQuestionOrder.Add(iCounter)
             Next
 
             If bIsRandomized = True Then
-                ShuffleInPlace(arRandomString)
+                ShuffleInPlace(arQuestionOrder)
             End If
 
-            q = 1
+            iPosition = 1
 
-            For Each rsi As Integer In arRandomString
+            For Each iOriginal As Integer In arQuestionOrder
 
-                aQuestions(q) = sQUESTIONS(rsi)
-                aAnswer1(q) = sANSWER1(rsi)
-                aAnswer2(q) = sANSWER2(rsi)
-                aAnswer3(q) = sANSWER3(rsi)
-                aAnswer4(q) = sANSWER4(rsi)
-                aAnswer5(q) = sANSWER5(rsi)
-                aAnswer6(q) = sANSWER6(rsi)
-                aCorrectAnswers(q) = iCORRECT(rsi)
-                aDescriptions(q) = sCORRECTDESC(rsi)
-                aImages(q) = sIMAGE(rsi)
-                aImages2(q) = sIMAGE2(rsi)
-                aImages3(q) = sIMAGE3(rsi)
+                aQuestions(iPosition) = sQUESTIONS(iOriginal)
+                aAnswer1(iPosition) = sANSWER1(iOriginal)
+                aAnswer2(iPosition) = sANSWER2(iOriginal)
+                aAnswer3(iPosition) = sANSWER3(iOriginal)
+                aAnswer4(iPosition) = sANSWER4(iOriginal)
+                aAnswer5(iPosition) = sANSWER5(iOriginal)
+                aAnswer6(iPosition) = sANSWER6(iOriginal)
+                aCorrectAnswers(iPosition) = iCORRECT(iOriginal)
+                aDescriptions(iPosition) = sCORRECTDESC(iOriginal)
+                aImages(iPosition) = sIMAGE(iOriginal)
+                aImages2(iPosition) = sIMAGE2(iOriginal)
+                aImages3(iPosition) = sIMAGE3(iOriginal)
                 ' aOrderList maps each shown position back to its original question. A shuffle of
                 ' [3,1,2] gives aOrderList(1) = 3.
-                aOrderList(q) = rsi
+                aOrderList(iPosition) = iOriginal
 
                 ' The cap applies only to shuffled quizzes, and fixed-order quizzes keep every
                 ' question. With 50 questions and a cap of 10, copying stops after position 10 and
                 ' the total becomes 10.
                 If iMaxQuestionCount > 0 And bIsRandomized = True Then
-                    If q >= iMaxQuestionCount Then
+                    If iPosition >= iMaxQuestionCount Then
                         iTotalQuestions = iMaxQuestionCount
                         Exit For
                     End If
                 End If
 
-                q = q + 1
+                iPosition = iPosition + 1
 
             Next
 

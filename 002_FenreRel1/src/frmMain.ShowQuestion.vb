@@ -112,11 +112,11 @@ Partial Public Class frmMain
         ' blank entry or a missing file hides this window. The entry is tried as given first, then
         ' relative to the quiz file's folder: "pic.jpg" with quiz C:\Q\a.ezq becomes C:\Q\pic.jpg.
         If Trim(aImages(iQuestion)) <> "" And (File.Exists(Trim(aImages(iQuestion))) Or File.Exists(Path.GetDirectoryName(sQuestionFileName) & "\" & Trim(aImages(iQuestion)))) Then
-            Dim sFileName2Use As String
+            Dim sImageFile As String
             ' IIf evaluates both branches, and the first wins when the entry exists as given.
-            sFileName2Use = IIf(File.Exists(Trim(aImages(iQuestion))), Trim(aImages(iQuestion)), Path.GetDirectoryName(sQuestionFileName) & "\" & Trim(aImages(iQuestion)))
+            sImageFile = IIf(File.Exists(Trim(aImages(iQuestion))), Trim(aImages(iQuestion)), Path.GetDirectoryName(sQuestionFileName) & "\" & Trim(aImages(iQuestion)))
 
-            LoadImageClone(sFileName2Use, frmImage.picImage)
+            LoadImageClone(sImageFile, frmImage.picImage)
 
             frmImage.WindowState = FormWindowState.Normal
             ' The click handler runs only when the cursor marker is exactly the string
@@ -143,10 +143,10 @@ Partial Public Class frmMain
         End If
 
         If Trim(aImages2(iQuestion)) <> "" And (File.Exists(Trim(aImages2(iQuestion))) Or File.Exists(Path.GetDirectoryName(sQuestionFileName) & "\" & Trim(aImages2(iQuestion)))) Then
-            Dim sFileName2Use As String
-            sFileName2Use = IIf(File.Exists(Trim(aImages2(iQuestion))), Trim(aImages2(iQuestion)), Path.GetDirectoryName(sQuestionFileName) & "\" & Trim(aImages2(iQuestion)))
+            Dim sImageFile As String
+            sImageFile = IIf(File.Exists(Trim(aImages2(iQuestion))), Trim(aImages2(iQuestion)), Path.GetDirectoryName(sQuestionFileName) & "\" & Trim(aImages2(iQuestion)))
 
-            LoadImageClone(sFileName2Use, frmImage2.picImage)
+            LoadImageClone(sImageFile, frmImage2.picImage)
 
             frmImage2.WindowState = FormWindowState.Normal
             If frmImage2.picImageCursor = "Cursors.Cross" Then
@@ -167,10 +167,10 @@ Partial Public Class frmMain
         End If
 
         If Trim(aImages3(iQuestion)) <> "" And (File.Exists(Trim(aImages3(iQuestion))) Or File.Exists(Path.GetDirectoryName(sQuestionFileName) & "\" & Trim(aImages3(iQuestion)))) Then
-            Dim sFileName2Use As String
-            sFileName2Use = IIf(File.Exists(Trim(aImages3(iQuestion))), Trim(aImages3(iQuestion)), Path.GetDirectoryName(sQuestionFileName) & "\" & Trim(aImages3(iQuestion)))
+            Dim sImageFile As String
+            sImageFile = IIf(File.Exists(Trim(aImages3(iQuestion))), Trim(aImages3(iQuestion)), Path.GetDirectoryName(sQuestionFileName) & "\" & Trim(aImages3(iQuestion)))
 
-            LoadImageClone(sFileName2Use, frmImage3.picImage)
+            LoadImageClone(sImageFile, frmImage3.picImage)
 
             frmImage3.WindowState = FormWindowState.Normal
             If frmImage3.picImageCursor = "Cursors.Cross" Then
