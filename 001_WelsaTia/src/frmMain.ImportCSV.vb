@@ -9,7 +9,7 @@ Imports Chilkat
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-#Region "System Menu"
+#Region "Import Questions from CSV"
     Private Sub mnuImport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuImport.Click
         ' Unregistered copies cannot import and get the registration prompt instead.
         If bRegistered = False Then

@@ -168,7 +168,7 @@ Partial Public Class frmMain
         Dim aImages2Check As New ArrayList
         Dim aImages3Check As New ArrayList
 
-        If sQuestionRaw.StartsWith("~ezqt103~~") Then
+        If sQuestionRaw.StartsWith(sPackagePrefix) Then
             bIsEncrypted = True
 
             'Read the binary data file
@@ -448,14 +448,14 @@ Partial Public Class frmMain
                 numScore.Value = iPassMark
             End If
 
-            If CStr(LCase(Trim(objReader.GetString("quiz", "back", "yes")))) = "no" Then
+            If LCase(Trim(objReader.GetString("quiz", "back", "yes"))) = "no" Then
                 cbBack.Checked = True
             Else
                 cbBack.Checked = False
             End If
 
             'Set initial display values
-            If CStr(LCase(Trim(objReader.GetString("quiz", "alphalist", "no")))) = "yes" Then
+            If LCase(Trim(objReader.GetString("quiz", "alphalist", "no"))) = "yes" Then
                 chkAlphaList.Checked = True
             Else
                 chkAlphaList.Checked = False

@@ -456,7 +456,7 @@ Partial Public Class frmMain
             ' No goes on without saving, Cancel stops, and Yes stops only when SaveQuiz returns
             ' False. SaveQuiz gets True only when a file was opened before.
             If tmpResult = MsgBoxResult.Yes Then
-                If SaveQuiz(IIf(sLastOpenedFile <> "", True, False)) = False Then
+                If SaveQuiz(sLastOpenedFile <> "") = False Then
                     Exit Sub
                 End If
             ElseIf tmpResult = MsgBoxResult.Cancel Then
@@ -682,7 +682,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub mnuBuildEXE_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBuildEXE.Click
         If bIsChanged = True Or sLastOpenedFile = "" Then
-            If SaveQuiz(IIf(sLastOpenedFile <> "", True, False)) = False Then Exit Sub
+            If SaveQuiz(sLastOpenedFile <> "") = False Then Exit Sub
         End If
         If CheckChilkat() = False Then
             MsgBox("Unable to load ""ChilkatDotNet.dll""!" & vbCrLf & vbCrLf & "This is required to create Self-Contained Executable Quiz files." & vbCrLf & vbCrLf & "Please reinstall FenreRel to resolve this issue.", MsgBoxStyle.Critical)

@@ -29,7 +29,7 @@ Partial Public Class frmMain
             ' so the edits are kept.
             If btnResult = Microsoft.VisualBasic.MsgBoxResult.Yes Then
                 ' True is passed only when the package already has a file.
-                If SaveQuiz(IIf(sLastOpenedFile = "", False, True)) = False Then Exit Sub
+                If SaveQuiz(sLastOpenedFile <> "") = False Then Exit Sub
             ElseIf btnResult = Microsoft.VisualBasic.MsgBoxResult.Cancel Then
                 Exit Sub
             End If
@@ -124,7 +124,7 @@ Partial Public Class frmMain
             End Try
 
             If btnResult = Microsoft.VisualBasic.MsgBoxResult.Yes Then
-                If SaveQuiz(IIf(sLastOpenedFile = "", False, True)) = False Then Exit Sub
+                If SaveQuiz(sLastOpenedFile <> "") = False Then Exit Sub
             ElseIf btnResult = Microsoft.VisualBasic.MsgBoxResult.Cancel Then
                 Exit Sub
             End If

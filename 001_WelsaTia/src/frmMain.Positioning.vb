@@ -124,7 +124,7 @@ Partial Public Class frmMain
             End If
             If btnResult = MsgBoxResult.Yes Then
                 ' If the save fails, closing is cancelled so the changes are kept in memory.
-                If SaveQuiz(CType(IIf(sLastOpenedFile <> "", True, False), Boolean)) = False Then
+                If SaveQuiz(sLastOpenedFile <> "") = False Then
                     e.Cancel = True
                     Exit Sub
                 Else

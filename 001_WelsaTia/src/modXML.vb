@@ -12,7 +12,7 @@ Namespace Global
     Public Module modXML
 
         ' Marks an encoded package text; both loaders test for exactly this prefix.
-        Private Const sPackagePrefix As String = "~ezqt103~~"
+        Public Const sPackagePrefix As String = "~ezqt103~~"
         ' The fixed phrase the AES key and IV are made from, so the same text always gives the
         ' same output.
         Private Const sKeyPhrase As String = "FenreRel Quiz Package Key"

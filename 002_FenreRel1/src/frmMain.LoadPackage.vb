@@ -117,7 +117,7 @@ Partial Public Class frmMain
 
         ' This prefix marks the zipped format. Its questions live in the serialized eztester.ezq
         ' table rather than in question sections.
-        If sIniFileData.StartsWith("~ezqt103~~") Then
+        If sIniFileData.StartsWith(sPackagePrefix) Then
 
             bIsZipped = True
 
