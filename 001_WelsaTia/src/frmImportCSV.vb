@@ -151,25 +151,25 @@ Public Class frmImportCSV
         ' A blank item is added so the top of the first row, which is the header height, can be
         ' measured. The list is then sized to show headers only. Measurements outside 10 to 35 are
         ' ignored.
-        Dim iTest As Integer = -1
+        Dim iHeaderHeight As Integer = -1
         Try
             lvColumns.Items.Add(New ListViewItem(""))
-            iTest = lvColumns.TopItem.Bounds.Top
+            iHeaderHeight = lvColumns.TopItem.Bounds.Top
             lvColumns.TopItem.Remove()
         Catch ex As Exception
-            iTest = -1
+            iHeaderHeight = -1
         End Try
-        If iTest >= 10 And iTest <= 35 Then
-            If iTest > lvColumns.ClientSize.Height Then
+        If iHeaderHeight >= 10 And iHeaderHeight <= 35 Then
+            If iHeaderHeight > lvColumns.ClientSize.Height Then
                 Do
                     lvColumns.Height += 1
                     Application.DoEvents()
-                Loop Until lvColumns.ClientSize.Height >= iTest
-            ElseIf iTest < lvColumns.ClientSize.Height Then
+                Loop Until lvColumns.ClientSize.Height >= iHeaderHeight
+            ElseIf iHeaderHeight < lvColumns.ClientSize.Height Then
                 Do
                     lvColumns.Height -= 1
                     Application.DoEvents()
-                Loop Until lvColumns.ClientSize.Height <= iTest
+                Loop Until lvColumns.ClientSize.Height <= iHeaderHeight
             End If
         End If
         ' Label1 is anchored to the bottom, so shrinking the form moves it up until it sits within

@@ -21,7 +21,7 @@ Module modCSV
                     Dim sReplaceComma As String = "___~~%cm_sepchar%~~___"
 
                     tf = New StreamReader(sFile)
-                    Dim line As New ArrayList
+                    Dim alLines As New ArrayList
 
                     Dim sLine As String = ""
                     Dim sColumns As String = ""
@@ -57,21 +57,21 @@ Module modCSV
                             Next
                             ' Doubled quotes are restored here; the splitting pass below turns
                             ' them back into the placeholder.
-                            line.Add(sColumns.Replace(sReplaceQuote, """""") & IIf(sColumns = "", "", sReplaceLineBreak) & sLine.Replace(sReplaceQuote, """"""))
+                            alLines.Add(sColumns.Replace(sReplaceQuote, """""") & IIf(sColumns = "", "", sReplaceLineBreak) & sLine.Replace(sReplaceQuote, """"""))
                             sColumns = ""
                             bThisColumnStart = False
                         ElseIf Not sLine.Contains("""") And bThisColumnStart Then
                             sColumns &= IIf(sColumns = "", "", sReplaceLineBreak) & sLine
                         Else
 AddLine:
-                            line.Add(sLine.Replace(sReplaceQuote, """"""))
+                            alLines.Add(sLine.Replace(sReplaceQuote, """"""))
                             bThisColumnStart = False
                         End If
                     Loop
 
                     Dim alColumnKeys As ArrayList = Nothing
 
-                    For Each s As String In line
+                    For Each s As String In alLines
                         Dim sCheck As String = s
 
                         ' Splitting on quote characters makes the text outside and inside quotes
@@ -225,7 +225,7 @@ AddLine:
             For Each al As Object In alValues
 
                 If al.GetType Is GetType(ArrayList) Then
-                    Dim i As System.Collections.DictionaryEntry
+                    Dim deEntry As System.Collections.DictionaryEntry
                     Dim sTempLineString As String = ""
                     Dim alTempRowArray As New ArrayList
 
@@ -233,10 +233,10 @@ AddLine:
 
                     If bUseKeysAsColumnHeaders And lRowCount = 1 Then
                         Dim lKeyCount As Long = 0
-                        For Each i In CType(al, ArrayList)
+                        For Each deEntry In CType(al, ArrayList)
                             lKeyCount += 1
                             ' A missing key is written as its 1-based position.
-                            alTempRowArray.Add(IIf(i.Key Is Nothing, lKeyCount.ToString, i.Key))
+                            alTempRowArray.Add(IIf(deEntry.Key Is Nothing, lKeyCount.ToString, deEntry.Key))
                         Next
                         For Each s As String In alTempRowArray
                             ' Quotes inside a value are doubled. For example, a"b is written as
@@ -255,9 +255,9 @@ AddLine:
                         alTempRowArray.Clear()
                     End If
 
-                    For Each i In CType(al, ArrayList)
+                    For Each deEntry In CType(al, ArrayList)
                         ' An unset value is written as an empty field.
-                        alTempRowArray.Add(IIf(i.Value Is Nothing, "", i.Value))
+                        alTempRowArray.Add(IIf(deEntry.Value Is Nothing, "", deEntry.Value))
                     Next
                     For Each s As String In alTempRowArray
                         ' With bQuoteAll set, every non-empty value is quoted. Empty values stay

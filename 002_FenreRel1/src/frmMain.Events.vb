@@ -196,8 +196,8 @@ Partial Public Class frmMain
 
         ' Resets answer slots 0 to 3000, so aAnswers must allow index 3000. Zero means no answer
         ' recorded.
-        For counter As Object = 0 To 3000
-            aAnswers(counter) = 0
+        For i As Integer = 0 To 3000
+            aAnswers(i) = 0
         Next
         lblTimeLimit.Text = "Loading Quiz Package..."
         lblTimeLimit.Left = Me.ClientSize.Width / 2 - lblTimeLimit.Width / 2

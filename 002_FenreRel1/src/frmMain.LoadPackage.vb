@@ -15,7 +15,7 @@ Partial Public Class frmMain
         Dim iCORRECT() As Integer, sCORRECTDESC() As String, sIMAGE() As String
         Dim iCORRECTTEMP() As Integer
         Dim sIMAGE2() As String, sIMAGE3() As String
-        Dim iCounter As Object, qCounter As Object
+        Dim iCounter As Integer, iQuestion As Integer
         Dim arCorrectAnswers As ArrayList, arDescriptions As ArrayList, arImages As ArrayList, arImages2 As ArrayList, arImages3 As ArrayList
         Dim bFoundAdditionalAnswers As Boolean
         Dim bFoundAdditionalImages As Boolean
@@ -831,63 +831,63 @@ PasswordAgain:
 
         ' Questions are read from index 1. The first blank question ends the list, so any after a
         ' gap are ignored.
-        For qCounter = 1 To 3000
+        For iQuestion = 1 To 3000
 
             If bIsZipped Then
 
                 '// Stops loading when the question is blank
-                If Trim(arQuestions(qCounter)) = "" Then
+                If Trim(arQuestions(iQuestion)) = "" Then
                     Exit For
                 End If
 
-                sQUESTIONS(qCounter) = arQuestions(qCounter)
-                sCORRECTDESC(qCounter) = arDescriptions(qCounter)
-                sANSWER1(qCounter) = arAnswer1(qCounter)
-                sANSWER2(qCounter) = arAnswer2(qCounter)
-                sANSWER3(qCounter) = arAnswer3(qCounter)
-                sIMAGE(qCounter) = arImages(qCounter)
+                sQUESTIONS(iQuestion) = arQuestions(iQuestion)
+                sCORRECTDESC(iQuestion) = arDescriptions(iQuestion)
+                sANSWER1(iQuestion) = arAnswer1(iQuestion)
+                sANSWER2(iQuestion) = arAnswer2(iQuestion)
+                sANSWER3(iQuestion) = arAnswer3(iQuestion)
+                sIMAGE(iQuestion) = arImages(iQuestion)
 
                 If Not bUnregistered Then
 
-                    sANSWER4(qCounter) = arAnswer4(qCounter)
-                    sANSWER5(qCounter) = arAnswer5(qCounter)
-                    sANSWER6(qCounter) = arAnswer6(qCounter)
-                    sIMAGE2(qCounter) = arImages2(qCounter)
-                    sIMAGE3(qCounter) = arImages3(qCounter)
+                    sANSWER4(iQuestion) = arAnswer4(iQuestion)
+                    sANSWER5(iQuestion) = arAnswer5(iQuestion)
+                    sANSWER6(iQuestion) = arAnswer6(iQuestion)
+                    sIMAGE2(iQuestion) = arImages2(iQuestion)
+                    sIMAGE3(iQuestion) = arImages3(iQuestion)
 
                 Else
 
                     ' Trial packages blank the fourth to sixth answers and the extra images.
                     ' Finding any of them adds a line to the limitations list.
-                    If arAnswer4(qCounter) <> "" Or arAnswer5(qCounter) <> "" Or arAnswer6(qCounter) <> "" Then
+                    If arAnswer4(iQuestion) <> "" Or arAnswer5(iQuestion) <> "" Or arAnswer6(iQuestion) <> "" Then
                         bFoundAdditionalAnswers = True
                     End If
 
-                    If arImages2(qCounter) <> "" Or arImages3(qCounter) <> "" Then
+                    If arImages2(iQuestion) <> "" Or arImages3(iQuestion) <> "" Then
                         bFoundAdditionalImages = True
                     End If
 
-                    sANSWER4(qCounter) = ""
-                    sANSWER5(qCounter) = ""
-                    sANSWER6(qCounter) = ""
-                    sIMAGE2(qCounter) = ""
-                    sIMAGE3(qCounter) = ""
+                    sANSWER4(iQuestion) = ""
+                    sANSWER5(iQuestion) = ""
+                    sANSWER6(iQuestion) = ""
+                    sIMAGE2(iQuestion) = ""
+                    sIMAGE3(iQuestion) = ""
 
                 End If
 
-                iCORRECT(qCounter) = arCorrectAnswers(qCounter)
+                iCORRECT(iQuestion) = arCorrectAnswers(iQuestion)
 
             Else
 
                 '// Stops loading when the question is blank
-                If Trim(oIniFile.GetString("question" & qCounter, "question", "")) = "" Then
+                If Trim(oIniFile.GetString("question" & iQuestion, "question", "")) = "" Then
                     Exit For
                 End If
 
-                sQUESTIONS(qCounter) = oIniFile.GetString("question" & qCounter, "question", "")
-                sANSWER1(qCounter) = oIniFile.GetString("question" & qCounter, "answer1", "")
-                sANSWER2(qCounter) = oIniFile.GetString("question" & qCounter, "answer2", "")
-                sANSWER3(qCounter) = oIniFile.GetString("question" & qCounter, "answer3", "")
+                sQUESTIONS(iQuestion) = oIniFile.GetString("question" & iQuestion, "question", "")
+                sANSWER1(iQuestion) = oIniFile.GetString("question" & iQuestion, "answer1", "")
+                sANSWER2(iQuestion) = oIniFile.GetString("question" & iQuestion, "answer2", "")
+                sANSWER3(iQuestion) = oIniFile.GetString("question" & iQuestion, "answer3", "")
 
                 If Not bUnregistered Then
 
@@ -895,40 +895,40 @@ PasswordAgain:
                     '// - Add these three answer values and place them where
                     '// it would be appropriate in the decoder and normal flow
                     '// of the program.
-                    sANSWER4(qCounter) = oIniFile.GetString("question" & qCounter, "answer4", "")
-                    sANSWER5(qCounter) = oIniFile.GetString("question" & qCounter, "answer5", "")
-                    sANSWER6(qCounter) = oIniFile.GetString("question" & qCounter, "answer6", "")
+                    sANSWER4(iQuestion) = oIniFile.GetString("question" & iQuestion, "answer4", "")
+                    sANSWER5(iQuestion) = oIniFile.GetString("question" & iQuestion, "answer5", "")
+                    sANSWER6(iQuestion) = oIniFile.GetString("question" & iQuestion, "answer6", "")
 
-                    sIMAGE2(qCounter) = oIniFile.GetString("question" & qCounter, "image2", "")
-                    sIMAGE3(qCounter) = oIniFile.GetString("question" & qCounter, "image3", "")
+                    sIMAGE2(iQuestion) = oIniFile.GetString("question" & iQuestion, "image2", "")
+                    sIMAGE3(iQuestion) = oIniFile.GetString("question" & iQuestion, "image3", "")
 
                 Else
 
-                    If Not oIniFile.GetString("question" & qCounter, "answer4", "") = "" Or Not oIniFile.GetString("question" & qCounter, "answer5", "") = "" Or Not oIniFile.GetString("question" & qCounter, "answer6", "") = "" Then
+                    If Not oIniFile.GetString("question" & iQuestion, "answer4", "") = "" Or Not oIniFile.GetString("question" & iQuestion, "answer5", "") = "" Or Not oIniFile.GetString("question" & iQuestion, "answer6", "") = "" Then
                         bFoundAdditionalAnswers = True
                     End If
 
-                    If Not oIniFile.GetString("question" & qCounter, "image2", "") = "" Or Not oIniFile.GetString("question" & qCounter, "image3", "") = "" Then
+                    If Not oIniFile.GetString("question" & iQuestion, "image2", "") = "" Or Not oIniFile.GetString("question" & iQuestion, "image3", "") = "" Then
                         bFoundAdditionalImages = True
                     End If
 
-                    sANSWER4(qCounter) = ""
-                    sANSWER5(qCounter) = ""
-                    sANSWER6(qCounter) = ""
-                    sIMAGE2(qCounter) = ""
-                    sIMAGE3(qCounter) = ""
+                    sANSWER4(iQuestion) = ""
+                    sANSWER5(iQuestion) = ""
+                    sANSWER6(iQuestion) = ""
+                    sIMAGE2(iQuestion) = ""
+                    sIMAGE3(iQuestion) = ""
 
                 End If
 
-                iCORRECT(qCounter) = oIniFile.GetString("question" & qCounter, "correct", "")
-                sCORRECTDESC(qCounter) = oIniFile.GetString("question" & qCounter, "correctdescription", "")
-                sIMAGE(qCounter) = oIniFile.GetString("question" & qCounter, "image", "")
+                iCORRECT(iQuestion) = oIniFile.GetString("question" & iQuestion, "correct", "")
+                sCORRECTDESC(iQuestion) = oIniFile.GetString("question" & iQuestion, "correctdescription", "")
+                sIMAGE(iQuestion) = oIniFile.GetString("question" & iQuestion, "image", "")
 
             End If
 
             iTotalQuestions = iTotalQuestions + 1
 
-        Next qCounter
+        Next iQuestion
 
         If bFoundAdditionalAnswers = True Then
             sLimitations = sLimitations & IIf(Not sLimitations = "", vbNewLine, "") & " - More than Three Answers per Question"
